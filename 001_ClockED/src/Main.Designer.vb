@@ -227,7 +227,7 @@
         'Main
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(7.0!, 13.0!)
-        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
         Me.BackColor = System.Drawing.Color.White
         Me.BackgroundImage = My.Resources.Resources.ClockED_Back
         Me.ClientSize = New System.Drawing.Size(297, 50)

@@ -18,8 +18,6 @@ Partial Public Class config
 
     Public Shared ReadOnly Config_Share As New config()
 
-    Public Shared ReadOnly Sync_TimeBW As New System.ComponentModel.BackgroundWorker
-
     '================================================
 
 #End Region

@@ -108,7 +108,7 @@ Partial Public Class config
     ''' <summary>
     ''' Shared, so one worker and its event handlers serve every instance of this form.
     ''' </summary>
-    Friend Shared WithEvents Sync_TimeBW As System.ComponentModel.BackgroundWorker
+    Friend Shared WithEvents Sync_TimeBW As New System.ComponentModel.BackgroundWorker
     ''' <summary>
     ''' Both take SYSTEMTIME by reference, and the time in it is UTC, not local. They return zero
     ''' when the call fails; SetSystemTime fails when the process lacks the privilege to change the
