@@ -15,8 +15,15 @@ build() {
   dotnet build "$ROOT/ClockED.slnx" -nologo -v q -clp:NoSummary
 }
 
+# The placeholder fonts go into the Fonts folder, where the installer puts the clock's fonts.
+fonts() {
+  mkdir -p "$INSTALL/ClockED" "$HOME/.fonts" "$HOME/Desktop" "$HOME/AppData"
+  cp "$ROOT"/001_ClockED/src/Resources/Fonts/* "$HOME/.fonts/"
+}
+
 layout() {
-  mkdir -p "$INSTALL/ClockED" "$CORE" "$HOME/Desktop" "$HOME/AppData"
+  fonts
+  mkdir -p "$CORE"
   cp "$ROOT"/001_ClockED/src/bin/Debug/net48/*.{exe,dll} "$INSTALL/ClockED/"
   cp "$ROOT"/002_ClockEDConfig/src/bin/Debug/net48/*.{exe,dll} "$CORE/"
 }
@@ -52,6 +59,6 @@ case "$1" in
   clocked) build; layout; registry; display; cd "$INSTALL/ClockED"; exec mono ClockED.exe ;;
   config) build; layout; registry; display; cd "$CORE"; exec mono Config.exe ;;
   test) CORE=$ROOT/tests/ClockED.Tests/bin/Debug/net48; INSTALL=$HOME/Pelronor
-        mkdir -p "$INSTALL/ClockED" "$HOME/Desktop" "$HOME/AppData"; registry; display; cd "$CORE"; exec mono ClockED.Tests.exe ;;
+        fonts; registry; display; cd "$CORE"; exec mono ClockED.Tests.exe ;;
   *) sed -n '2,8p' "$0"; exit 2 ;;
 esac
