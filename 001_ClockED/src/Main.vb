@@ -73,10 +73,10 @@ Public Class Main
     Public Lunch, LunchEnd, Work, Time As String
     Public NotificationStatus As Boolean = False
     Friend Notify, NotifyT, chime As Boolean
-    Friend BugReport As New MailMessage("sender@mail.example", "reports@mail.example", ERRCode, ERRMsg)
-    Friend BugClient As New SmtpClient("mail.example")
     Friend ERRCode As String
-    Friend ERRMsg As String
+    Friend ERRMsg As String = ""
+    Friend BugReport As New MailMessage("sender@mail.example", "reports@mail.example", ERRCode, ERRMsg)
+    Friend BugClient As New SmtpClient(My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\Pelronor\ClockED\Config", "ReportServer", "mail.example"))
     'Registry Configuration Values
     Public ConfigSTR As String = "HKEY_CURRENT_USER\Software\Pelronor\ClockED\Config"
     Public ConfigSTR2 As Object = "ClockED\Config\"
@@ -223,7 +223,7 @@ Public Class Main
             If AboveBTN.Text = "O" Then
                 'Collapse
                 If CustCompact And FileIO.FileSystem.FileExists(CompactBack) Then
-                    Me.BackgroundImage = System.Drawing.Image.FromFile(CompactBack)
+                    Me.BackgroundImage = System.Drawing.Image.FromFile(CompactBack.Replace("\", IO.Path.DirectorySeparatorChar))
                 Else
                     Me.BackgroundImage = My.Resources.ClockED_Back_Top_
                 End If
@@ -243,7 +243,7 @@ Public Class Main
             Else
                 'Expand
                 If CustBack And FileIO.FileSystem.FileExists(FullBack) Then
-                    Me.BackgroundImage = System.Drawing.Image.FromFile(FullBack)
+                    Me.BackgroundImage = System.Drawing.Image.FromFile(FullBack.Replace("\", IO.Path.DirectorySeparatorChar))
                 Else
                     Me.BackgroundImage = My.Resources.ClockED_Back
                 End If

@@ -1,3 +1,4 @@
+Imports System.Reflection
 Imports System.Threading
 
 ''' <summary>
@@ -6,6 +7,8 @@ Imports System.Threading
 ''' </summary>
 Module UI
     Private Host As Control
+    ' An assertion that failed inside a dialog's modal loop, thrown again when the work returns.
+    Private Pending As Exception
 
     Sub Run(ByVal Work As Action)
         If Host Is Nothing Then
@@ -29,6 +32,8 @@ Module UI
                             Failure = ex
                         End Try
                     End Sub)
+        If Failure Is Nothing Then Failure = Pending
+        Pending = Nothing
         If Failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(Failure).Throw()
     End Sub
 
@@ -41,22 +46,64 @@ Module UI
         End While
     End Sub
 
+    ''' <summary>Raises a protected event method such as OnMouseHover on a control.</summary>
+    Sub Raise(ByVal Target As Object, ByVal Name As String, ByVal Args As EventArgs)
+        Target.GetType().GetMethod(Name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public, Nothing,
+                                   {Args.GetType()}, Nothing).Invoke(Target, {Args})
+    End Sub
+
+    ''' <summary>A click as a person makes it: MouseDown, Click, MouseClick, MouseUp.</summary>
+    Sub Click(ByVal Target As Control, Optional ByVal Button As MouseButtons = MouseButtons.Left)
+        Dim Args As New MouseEventArgs(Button, 1, 2, 2, 0)
+        Raise(Target, "OnMouseDown", Args)
+        Raise(Target, "OnClick", EventArgs.Empty)
+        Raise(Target, "OnMouseClick", Args)
+        Raise(Target, "OnMouseUp", Args)
+    End Sub
+
+    ''' <summary>Once an open form that Find picks is shown, Act runs on it.</summary>
+    Sub WhenShown(ByVal Find As Func(Of Form, Boolean), ByVal Act As Action(Of Form))
+        Dim Watcher As New Windows.Forms.Timer With {.Interval = 50}
+        AddHandler Watcher.Tick, Sub()
+                                     For Each Open As Form In Application.OpenForms
+                                         If Open.Visible AndAlso Find(Open) Then
+                                             Watcher.Stop()
+                                             Try
+                                                 Act(Open)
+                                             Catch ex As Exception
+                                                 Pending = ex
+                                                 Open.Close()
+                                             End Try
+                                             Exit For
+                                         End If
+                                     Next
+                                 End Sub
+        Watcher.Start()
+    End Sub
+
     ''' <summary>
-    ''' Answers the next Cypher dialog that opens with OK or Cancel and returns its text as the
-    ''' program showed it.
+    ''' Answers the next Cypher dialog with OK or Cancel; the function returns the dialog's
+    ''' title and text as they were shown.
     ''' </summary>
     Function Answer(ByVal Result As DialogResult) As Func(Of String)
         Dim Shown As String = Nothing
-        Dim Clicker As New Windows.Forms.Timer With {.Interval = 50}
-        AddHandler Clicker.Tick, Sub()
-                                     Dim Dialog = Global.Cypher.Cypher.WDialog
-                                     If Dialog.Visible Then
-                                         Clicker.Stop()
-                                         Shown = Dialog.MsgLB.Text
-                                         If Result = DialogResult.OK Then Dialog.OK_Button.PerformClick() Else Dialog.Cancel_Button.PerformClick()
-                                     End If
-                                 End Sub
-        Clicker.Start()
+        WhenShown(Function(Open) Open Is Global.Cypher.Cypher.WDialog,
+                  Sub(Open)
+                      Dim Dialog = Global.Cypher.Cypher.WDialog
+                      Shown = Dialog.Text & ": " & Dialog.MsgLB.Text
+                      If Result = DialogResult.OK Then Dialog.OK_Button.PerformClick() Else Dialog.Cancel_Button.PerformClick()
+                  End Sub)
         Return Function() Shown
     End Function
+
+    ''' <summary>Presses the button of the message box with the given caption.</summary>
+    Sub Press(ByVal Caption As String, ByVal ButtonText As String, Optional ByVal Before As Action = Nothing)
+        WhenShown(Function(Open) Open.Text = Caption,
+                  Sub(Open)
+                      If Before IsNot Nothing Then Before()
+                      For Each Item As Control In Open.Controls
+                          If TypeOf Item Is Button AndAlso Item.Text.Replace("&", "") = ButtonText Then CType(Item, Button).PerformClick()
+                      Next
+                  End Sub)
+    End Sub
 End Module
