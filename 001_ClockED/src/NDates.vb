@@ -331,7 +331,6 @@ Public Class NDates
             End If
 
             If TimeSpecific = True Then
-                CompleteTLB = Main.UsrPref & "\NDates\" & HourInt & "." & MinuteInt & " " & MonthInt & "-" & DayInt
 
                 If My.Computer.FileSystem.FileExists(CompleteTLB) Then
                     SaveOtTime = My.Computer.FileSystem.ReadAllText(CompleteTLB)
@@ -344,7 +343,7 @@ Public Class NDates
                         If SaveOtTime = ReadText Then
 
                         Else
-                            Registry.CurrentUser.OpenSubKey("Software\Pelronor\ClockED\", True).DeleteValue("NDate_Time")
+                            Registry.CurrentUser.OpenSubKey("Software\Pelronor\ClockED", True).DeleteValue("NDate_Time")
                         End If
                     Catch ex As Exception
 
@@ -366,7 +365,7 @@ Public Class NDates
                         If SaveOtTime = ReadText Then
 
                         Else
-                            Registry.CurrentUser.OpenSubKey("Software\Pelronor\ClockED\", True).DeleteValue("NDate")
+                            Registry.CurrentUser.OpenSubKey("Software\Pelronor\ClockED", True).DeleteValue("NDate")
                         End If
                     Catch ex As Exception
 
@@ -528,12 +527,12 @@ Public Class NDates
                 Main.PresetMode_Text("Would you like to reset all notifications?", 2, Nothing)
                 If Main.WDialog = Windows.Forms.DialogResult.OK Then
                     Try
-                        Registry.CurrentUser.OpenSubKey("Software\Pelronor\ClockED\", True).DeleteValue("NDate")
+                        Registry.CurrentUser.OpenSubKey("Software\Pelronor\ClockED", True).DeleteValue("NDate")
                     Catch ex As Exception
 
                     End Try
                     Try
-                        Registry.CurrentUser.OpenSubKey("Software\Pelronor\ClockED\", True).DeleteValue("NDate_Time")
+                        Registry.CurrentUser.OpenSubKey("Software\Pelronor\ClockED", True).DeleteValue("NDate_Time")
                     Catch ex As Exception
 
                     End Try

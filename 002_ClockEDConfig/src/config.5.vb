@@ -156,7 +156,7 @@ Partial Public Class config
                 ' step throws.
                 ResetKeyPress = False
                 CustomizationOptions_Combo.ForeColor = Color.Black
-                Dim ColorSTR As String = "Software\Pelronor\ClockED\Config\"
+                Dim ColorSTR As String = "Software\Pelronor\ClockED\Config"
                 ' Nothing is deleted unless WDialog holds OK after this prompt.
                 PresetMode_Text(CustomizationOptions_Combo.SelectedItem.ToString, 1, Nothing)
                 If WDialog = DialogResult.OK Then
@@ -170,7 +170,7 @@ Partial Public Class config
                         ' These options were saved as "~" plus the option text, so the same name
                         ' is deleted here.
                         ElseIf .Text = "Compact" Or .Text = "Compact Color" Or .Text = "Config" Or .Text = "Description" Or .Text = "Full" Or .Text = "Full Color" Or .Text = "Text" Then
-                            Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Pelronor\ClockED\Config\", True).DeleteValue("~" & CustomizationOptions_Combo.Text)
+                            Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Pelronor\ClockED\Config", True).DeleteValue("~" & CustomizationOptions_Combo.Text)
                         End If
                     End With
                     ' Icon also removes !Icon under the key named by Program, besides the ClockED

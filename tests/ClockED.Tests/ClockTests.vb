@@ -19,6 +19,9 @@ Public Class ClockTests
     ''' <summary>A clock started anew in the given mode, so that it reads the settings again.</summary>
     Public Shared Function Restarted(Optional ByVal Mode As String = "O") As Main
         If MyProject.Forms.Main.Visible Then MyProject.Forms.Main.Close()
+        ' Closing the clock disposes its Notable Dates window and with it Cypher's shared banner;
+        ' a program started anew has a new one.
+        If Global.Cypher.dialog.NDate_WebwarePic.IsDisposed Then Global.Cypher.dialog.NDate_WebwarePic = New PictureBox
         Registry.SetValue(RegSTR, "Mode", Mode)
         Return Clock()
     End Function

@@ -10,6 +10,7 @@ Module Program
 
     Function Main() As Integer
         Using Runner = AssemblyRunner.WithoutAppDomain(Reflection.Assembly.GetExecutingAssembly().Location)
+            Runner.OnTestStarting = Sub(Info) Console.WriteLine("Running " & Info.TestDisplayName)
             Runner.OnTestPassed = Sub(Info) Passed += 1
             Runner.OnTestFailed = Sub(Info)
                                       Failed += 1
@@ -17,8 +18,8 @@ Module Program
                                   End Sub
             Runner.OnExecutionComplete = Sub(Info) Finished.Set()
             Runner.Start(parallel:=False)
-            Finished.WaitOne()
-            While Runner.Status <> AssemblyRunnerStatus.Idle
+            If Not Finished.WaitOne(TimeSpan.FromMinutes(10)) Then Console.WriteLine("Timed out")
+            While Runner.Status <> AssemblyRunnerStatus.Idle And Finished.WaitOne(0)
                 Thread.Sleep(50)
             End While
         End Using

@@ -82,18 +82,23 @@ Module UI
     End Sub
 
     ''' <summary>
-    ''' Answers the next Cypher dialog with OK or Cancel; the function returns the dialog's
-    ''' title and text as they were shown.
+    ''' Answers the next Cypher dialogs, in turn, with OK or Cancel; the function returns each
+    ''' dialog's title and text as they were shown.
     ''' </summary>
-    Function Answer(ByVal Result As DialogResult) As Func(Of String)
-        Dim Shown As String = Nothing
-        WhenShown(Function(Open) Open Is Global.Cypher.Cypher.WDialog,
-                  Sub(Open)
-                      Dim Dialog = Global.Cypher.Cypher.WDialog
-                      Shown = Dialog.Text & ": " & Dialog.MsgLB.Text
-                      If Result = DialogResult.OK Then Dialog.OK_Button.PerformClick() Else Dialog.Cancel_Button.PerformClick()
-                  End Sub)
-        Return Function() Shown
+    Function Answer(ByVal ParamArray Results() As DialogResult) As Func(Of String)
+        Dim Shown As New List(Of String)
+        Dim Next_ As Action = Nothing
+        Next_ = Sub()
+                    WhenShown(Function(Open) Open Is Global.Cypher.Cypher.WDialog,
+                              Sub(Open)
+                                  Dim Dialog = Global.Cypher.Cypher.WDialog
+                                  Shown.Add(Dialog.Text & ": " & Dialog.MsgLB.Text)
+                                  If Results(Shown.Count - 1) = DialogResult.OK Then Dialog.OK_Button.PerformClick() Else Dialog.Cancel_Button.PerformClick()
+                                  If Shown.Count < Results.Length Then Next_()
+                              End Sub)
+                End Sub
+        Next_()
+        Return Function() String.Join(" | ", Shown)
     End Function
 
     ''' <summary>Presses the button of the message box with the given caption.</summary>
