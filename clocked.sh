@@ -36,6 +36,11 @@ regkey() {
   { echo "<values>"; while [ $# -gt 0 ]; do echo "<value name=\"$1\" type=\"$2\">$3</value>"; shift 3; done; echo "</values>"; } > "$dir/values.xml"
 }
 
+# Without a sound card, ALSA's default device is the null one, so that a tone plays and ends.
+sound() {
+  [ -e /dev/snd ] || [ -f "$HOME/.asoundrc" ] || echo 'pcm.!default { type null }' > "$HOME/.asoundrc"
+}
+
 registry() {
   local hklm=${MONO_REGISTRY_PATH:-/etc/mono/registry}/LocalMachine hkcu=$HOME/.mono/registry/CurrentUser
   local explorer=software/microsoft/windows/currentversion/explorer
@@ -56,9 +61,9 @@ display() {
 
 case "$1" in
   build) build ;;
-  clocked) build; layout; registry; display; cd "$INSTALL/ClockED"; exec mono ClockED.exe ;;
-  config) build; layout; registry; display; cd "$CORE"; exec mono Config.exe ;;
+  clocked) build; layout; registry; sound; display; cd "$INSTALL/ClockED"; exec mono ClockED.exe ;;
+  config) build; layout; registry; sound; display; cd "$CORE"; exec mono Config.exe ;;
   test) CORE=$ROOT/tests/ClockED.Tests/bin/Debug/net48; INSTALL=$HOME/Pelronor
-        fonts; registry; display; cd "$CORE"; exec mono ClockED.Tests.exe ;;
+        fonts; registry; sound; display; cd "$CORE"; exec mono ClockED.Tests.exe ;;
   *) sed -n '2,8p' "$0"; exit 2 ;;
 esac

@@ -85,7 +85,7 @@ Partial Public Class config
                             FileIO.FileSystem.CopyFile(SkinDialog.FileName, UsrPref & "\Config_Background.cnf", True)
                             ' The form reloads from the copied file, not the picked source, so the
                             ' source can later be moved or deleted.
-                            Me.BackgroundImage = Bitmap.FromFile(UsrPref & "\Config_Background.cnf")
+                            Me.BackgroundImage = Bitmap.FromFile((UsrPref & "\Config_Background.cnf").Replace("\", IO.Path.DirectorySeparatorChar))
                             My.Computer.Registry.SetValue(Program_ConfigSTR, "~" & CustomizationOptions_Combo.SelectedItem, 1, Microsoft.Win32.RegistryValueKind.DWord)
                         End If
                     Catch ex As Exception

@@ -10,6 +10,8 @@ Module Program
 
     Function Main() As Integer
         Using Runner = AssemblyRunner.WithoutAppDomain(Reflection.Assembly.GetExecutingAssembly().Location)
+            Dim Only = Environment.GetEnvironmentVariable("TEST_FILTER")
+            If Only <> "" Then Runner.TestCaseFilter = Function(Test) Test.DisplayName.Contains(Only)
             Runner.OnTestStarting = Sub(Info) Console.WriteLine("Running " & Info.TestDisplayName)
             Runner.OnTestPassed = Sub(Info) Passed += 1
             Runner.OnTestFailed = Sub(Info)

@@ -112,3 +112,34 @@ Module UI
                   End Sub)
     End Sub
 End Module
+
+''' <summary>Answers the file and colour dialogs that Config opens, as a person would.</summary>
+Module Dialogs
+    Private Function Find(Of T As Control)(ByVal Parent As Control, ByVal Pick As Func(Of T, Boolean)) As T
+        For Each Item As Control In Parent.Controls
+            If TypeOf Item Is T AndAlso Pick(Item) Then Return Item
+            Dim Inner = Find(Of T)(Item, Pick)
+            If Inner IsNot Nothing Then Return Inner
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>Picks FileName in the next file dialog titled Title.</summary>
+    Sub ChooseFile(ByVal Title As String, ByVal FileName As String)
+        UI.WhenShown(Function(Open) Open.Text = Title,
+                     Sub(Open)
+                         UI.Wait(700)
+                         Find(Of ComboBox)(Open, Function(Box) Box.Text = "" Or Box.Text.Contains(".")).Text = FileName
+                         Find(Of Button)(Open, Function(Item) Item.Text.Replace("&", "") = "Open").PerformClick()
+                     End Sub)
+    End Sub
+
+    ''' <summary>Picks Colour in the next colour dialog.</summary>
+    Sub ChooseColour(ByVal Dialog As ColorDialog, ByVal Colour As Color)
+        UI.WhenShown(Function(Open) Open.Text = "Color",
+                     Sub(Open)
+                         Dialog.Color = Colour
+                         Find(Of Button)(Open, Function(Item) Item.Text = "OK").PerformClick()
+                     End Sub)
+    End Sub
+End Module

@@ -1,0 +1,209 @@
+Imports ClockED_Config
+Imports Microsoft.Win32
+
+''' <summary>The configuration window, opened from the clock as a person opens it.</summary>
+Public Class ConfigTests
+    Private Const RegSTR As String = ClockTests.RegSTR
+    Private Const ConfigSTR As String = ClockTests.ConfigSTR
+    Private Const RunSTR As String = "HKEY_CURRENT_USER\Software\Microsoft\Windows\CurrentVersion\Run"
+
+    ''' <summary>Opens the window with the clock's Config label, lets Act use it, and closes it.</summary>
+    Public Shared Sub InConfig(ByVal Act As Action(Of config))
+        Dim Strip = ClockTests.Clock()
+        If Strip.AboveBTN.Text <> "O" Then UI.Click(Strip.AboveBTN)
+        UI.WhenShown(Function(Open) TypeOf Open Is config, Sub(Open)
+                                                               Act(Open)
+                                                               Open.Close()
+                                                           End Sub)
+        UI.Click(Strip.ConfigBTN)
+    End Sub
+
+    ''' <summary>Keeps Application.Exit, which some jobs call, from ending the tests' UI thread.</summary>
+    Private Shared Sub KeepRunning(ByVal Sender As Object, ByVal e As FormClosingEventArgs)
+        If e.CloseReason = CloseReason.ApplicationExitCall Then e.Cancel = True
+    End Sub
+
+    Private Shared Function Desktop() As String
+        Return My.Computer.FileSystem.SpecialDirectories.Desktop
+    End Function
+
+    <Fact>
+    Public Sub Open_ShowsStoredSettings_ChangesNone_CloseSavesPosition()
+        Registry.SetValue(RegSTR, "!Notify", "True")
+        Registry.SetValue(ConfigSTR, "!WorkStart", Color.Red.ToArgb)
+        Registry.SetValue(RunSTR, "ClockED", "/somewhere/ClockED.exe")
+        Registry.SetValue(ConfigSTR, "Group", 1)
+        Registry.SetValue(ConfigSTR, "Sync", 1)
+        Registry.SetValue(ConfigSTR, "Sync_Next", "December 1")
+        Registry.SetValue(RegSTR, "!Notification Tone", "True")
+        Registry.SetValue(ConfigSTR, "~Description", Color.Navy.ToArgb)
+        Registry.SetValue(ConfigSTR, "~Text", Color.Maroon.ToArgb)
+        Registry.SetValue(ConfigSTR, "!Icon", "Ico2")
+        UI.Run(Sub()
+                   InConfig(Sub(Window)
+                                Assert.Equal("Disable Work Timer", Window.WorkTimer_CB.Text)
+                                Assert.True(Window.WorkMTB.Enabled)
+                                Assert.Equal(Color.Red.ToArgb, Window.WorkStart_Color.BackColor.ToArgb)
+                                Assert.True(Window.Startup_CB.Checked)
+                                Assert.True(Window.GroupCB.Checked)
+                                Assert.True(Window.SynchronizeCB.Checked)
+                                Assert.Equal(Color.SkyBlue, Window.PlayToneLBTN.BackColor)
+                                Assert.Equal(Color.Navy.ToArgb, Window.DescriptionLB.ForeColor.ToArgb)
+                                Assert.Equal(Color.Maroon.ToArgb, Window.Startup_CB.ForeColor.ToArgb)
+                                Assert.Equal(ClockTests.CypherIcon("Ico2"), Window.Icon.ToBitmap.GetPixel(8, 8))
+                                Assert.Equal({"Sun", "Mon", "Tue", "Wed", "Thu", "Fri", "Sat"}, Window.WorkdaySLC.Items.Cast(Of String))
+                                Window.Location = New Point(70, 80)
+                            End Sub)
+                   Assert.Equal({"/somewhere/ClockED.exe", 1, 1, "December 1"}, {Registry.GetValue(RunSTR, "ClockED", Nothing), Registry.GetValue(ConfigSTR, "Group", Nothing),
+                                Registry.GetValue(ConfigSTR, "Sync", Nothing), Registry.GetValue(ConfigSTR, "Sync_Next", Nothing)})
+                   Assert.Equal({70, 80}, {Registry.GetValue(ConfigSTR, "X", Nothing), Registry.GetValue(ConfigSTR, "Y", Nothing)})
+                   Dim Opened As config = Nothing
+                   UI.WhenShown(Function(Open) TypeOf Open Is config, Sub(Open)
+                                                                          Opened = Open
+                                                                          Open.Close()
+                                                                      End Sub)
+                   UI.Raise(ClockTests.Clock(), "OnKeyUp", New KeyEventArgs(Keys.F2))
+                   Assert.NotNull(Opened)
+               End Sub)
+        Registry.SetValue(ConfigSTR, "Sync", 0)
+    End Sub
+
+    <Fact>
+    Public Sub ConfigExeAlone_ShowsItsWindow()
+        Dim Alone = Process.Start(New ProcessStartInfo("mono", "Config.exe") With {.UseShellExecute = False, .WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory})
+        Try
+            Threading.Thread.Sleep(6000)
+            Assert.False(Alone.HasExited)
+        Finally
+            Alone.Kill()
+        End Try
+    End Sub
+
+    Private Shared Sub Key(ByVal Box As Control, ByVal Code As Keys)
+        UI.Raise(Box, "OnKeyDown", New KeyEventArgs(Code))
+    End Sub
+
+    <Fact>
+    Public Sub WorkTimer_SwitchesAndTakesHoursInFourStages_ThenWorkdays()
+        Registry.SetValue(RegSTR, "!Notify", "False")
+        UI.Run(Sub() InConfig(Sub(Window)
+                                  UI.Click(Window.WorkTimer_CB)
+                                  Assert.Equal("True", Registry.GetValue(RegSTR, "!Notify", Nothing))
+                                  UI.Click(Window.WorkMTB)
+                                  Assert.Equal("90:00", Window.WorkMTB.Mask)
+                                  Dim Stages = {"#Work1", "#Lunch1", "#Lunch2", "#Work2"}
+                                  Dim Times = {"08:30", "12:15", "13:00", "17:45"}
+                                  For Stage = 0 To 3
+                                      Key(Window.WorkMTB, Keys.D0)
+                                      If Stage = 1 Then
+                                          Window.WorkMTB.Text = "24:00"
+                                          Key(Window.WorkMTB, Keys.Enter)
+                                          Assert.Equal("24:00", Window.WorkMTB.Text)
+                                      End If
+                                      Window.WorkMTB.Text = Times(Stage)
+                                      Key(Window.WorkMTB, Keys.Enter)
+                                      Assert.Equal(Times(Stage), Registry.GetValue(RegSTR, Stages(Stage), Nothing))
+                                  Next
+                                  Assert.Equal("Select Workdays", Window.WorkMTB.Text)
+                                  Assert.True(Window.WorkdaySLC.Visible)
+                                  Window.WorkdaySLC.SetItemChecked(1, True)
+                                  Window.WorkdaySLC.SetItemChecked(2, False)
+                                  Key(Window.WorkMTB, Keys.A)
+                                  Assert.Equal({"True", "False"}, {Registry.GetValue(RegSTR, "*Mon", Nothing), Registry.GetValue(RegSTR, "*Tue", Nothing)})
+                                  UI.Click(Window.WorkdaySelectLBTN)
+                                  Assert.False(Window.WorkdaySLC.Visible)
+                                  UI.Click(Window.WorkdaySelectLBTN)
+                                  Assert.True(Window.WorkdaySLC.Visible)
+                                  Window.WorkdaySLC.SetItemChecked(0, True)
+                                  UI.Click(Window.WorkdaySelectLBTN)
+                                  Assert.Equal("True", Registry.GetValue(RegSTR, "*Sun", Nothing))
+                                  UI.Click(Window.WorkTimer_CB)
+                                  Assert.Equal("False", Registry.GetValue(RegSTR, "!Notify", Nothing))
+                                  Assert.False(Window.WorkMTB.Enabled)
+                              End Sub))
+    End Sub
+
+    <Fact>
+    Public Sub LedColours_ChosenInTheColourDialog()
+        Registry.SetValue(RegSTR, "!Notify", "True")
+        UI.Run(Sub() InConfig(Sub(Window)
+                                  Dim Buttons = {Window.WorkStart_Color, Window.LunchStart_Color, Window.WorkEnd_Color, Window.NotWork_Color}
+                                  Dim Names = {"!WorkStart", "!LunchStart", "!WorkEnd", "!NotWork"}
+                                  Dim Colours = {Color.Gold, Color.Coral, Color.Plum, Color.Tan}
+                                  For Each i In Enumerable.Range(0, 4)
+                                      Dialogs.ChooseColour(Window.WorkStage_Color, Colours(i))
+                                      UI.Click(Buttons(i))
+                                      Assert.Equal(Colours(i).ToArgb, Registry.GetValue(ConfigSTR, Names(i), Nothing))
+                                  Next
+                              End Sub))
+    End Sub
+
+    <Fact>
+    Public Sub IconPicker_LeftClickSaves_RightClickCancels()
+        Registry.SetValue(ConfigSTR, "!Icon", "Ico1")
+        UI.Run(Sub() InConfig(Sub(Window)
+                                  Window.CustomizationOptions_Combo.SelectedItem = "Icon"
+                                  Assert.True(Window.SelectIcoPIC.Visible)
+                                  Assert.Equal(ClockTests.CypherIcon("Ico1"), CType(Window.SelectIcoPIC.Image, Bitmap).GetPixel(8, 8))
+                                  Window.SelectIcoDUD.SelectedIndex = 3
+                                  Assert.Equal(ClockTests.CypherIcon("Ico4"), CType(Window.SelectIcoPIC.Image, Bitmap).GetPixel(8, 8))
+                                  UI.Click(Window.SelectIcoPIC, MouseButtons.Right)
+                                  Assert.Equal("Ico1", Registry.GetValue(ConfigSTR, "!Icon", Nothing))
+                                  Assert.Equal(ClockTests.CypherIcon("Ico1"), Window.Icon.ToBitmap.GetPixel(8, 8))
+                                  Window.CustomizationOptions_Combo.SelectedIndex = -1
+                                  Window.CustomizationOptions_Combo.SelectedItem = "Icon"
+                                  Window.SelectIcoDUD.SelectedIndex = 2
+                                  UI.Click(Window.SelectIcoPIC)
+                                  Assert.Equal("Ico3", Registry.GetValue(ConfigSTR, "!Icon", Nothing))
+                                  Assert.False(Window.SelectIcoPIC.Visible)
+                              End Sub))
+    End Sub
+
+    <Fact>
+    Public Sub Backgrounds_CopiedToUsrPrefWithTheirFlags()
+        Dim Picture = IO.Path.Combine(IO.Path.GetTempPath(), "back.png")
+        Using Image As New Bitmap(469, 174)
+            Graphics.FromImage(Image).Clear(Color.Purple)
+            Image.Save(Picture, Imaging.ImageFormat.Png)
+        End Using
+        UI.Run(Sub() InConfig(Sub(Window)
+                                  For Each Back In {New With {.Name = "Compact", .Title = "Select Compact Background"}, New With {.Name = "Full", .Title = "Select Full Background"},
+                                                    New With {.Name = "Config", .Title = "Select Configuration Utility Background"}}
+                                      Dialogs.ChooseFile(Back.Title, Picture)
+                                      Window.CustomizationOptions_Combo.SelectedItem = Back.Name
+                                      Assert.Equal(IO.File.ReadAllBytes(Picture), IO.File.ReadAllBytes(Window.UsrPref & "\" & Back.Name & "_Background.cnf"))
+                                      Assert.Equal(1, Registry.GetValue(ConfigSTR, "~" & Back.Name, Nothing))
+                                  Next
+                                  Assert.Equal(Color.Purple.ToArgb, CType(Window.BackgroundImage, Bitmap).GetPixel(5, 5).ToArgb)
+                              End Sub))
+        For Each Name In {"~Compact", "~Full", "~Config"}
+            Registry.SetValue(ConfigSTR, Name, 0)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub Colours_SavedUnderTheirNames_ChartreuseRefused_ShiftReverts()
+        UI.Run(Sub() InConfig(Sub(Window)
+                                  Dim Options = {"Compact Color", "Compact & Exit", "Config & NDates", "Description", "Full Color", "Text"}
+                                  Dim Names = {"~Compact Color", "~C&E", "~C&NDates", "~Description", "~Full Color", "~Text"}
+                                  For Each i In Enumerable.Range(0, 6)
+                                      Dialogs.ChooseColour(Window.WorkStage_Color, Color.FromArgb(255, 10, 20, 30 + i))
+                                      Window.CustomizationOptions_Combo.SelectedItem = Options(i)
+                                      Assert.Equal(Color.FromArgb(255, 10, 20, 30 + i).ToArgb, Registry.GetValue(ConfigSTR, Names(i), Nothing))
+                                  Next
+                                  Assert.Equal(Color.FromArgb(255, 10, 20, 35).ToArgb, Window.Startup_CB.ForeColor.ToArgb)
+                                  Dialogs.ChooseColour(Window.WorkStage_Color, Color.Chartreuse)
+                                  Dim Shown = UI.Answer(DialogResult.OK)
+                                  Dialogs.ChooseColour(Window.WorkStage_Color, Color.Gold)
+                                  Window.CustomizationOptions_Combo.SelectedItem = "Full Color"
+                                  Assert.Equal("ClockED: Error: Error Code: ##1006C - Invalid color.", Shown())
+                                  Assert.Equal(Color.Gold.ToArgb, Registry.GetValue(ConfigSTR, "~Full Color", Nothing))
+                                  Key(Window.CustomizationOptions_Combo, Keys.ShiftKey)
+                                  Shown = UI.Answer(DialogResult.OK)
+                                  Window.CustomizationOptions_Combo.SelectedItem = "Compact & Exit"
+                                  Assert.Equal("ClockED: Confirmation: Deleting : Compact & Exit Color", Shown())
+                                  Assert.Null(Registry.GetValue(ConfigSTR, "~C&E", Nothing))
+                                  Assert.False(Window.ResetKeyPress)
+                              End Sub))
+    End Sub
+End Class
