@@ -64,6 +64,13 @@ case "$1" in
   clocked) build; layout; registry; sound; display; cd "$INSTALL/ClockED"; exec mono ClockED.exe ;;
   config) build; layout; registry; sound; display; cd "$CORE"; exec mono Config.exe ;;
   test) CORE=$ROOT/tests/ClockED.Tests/bin/Debug/net48; INSTALL=$HOME/Pelronor
-        fonts; registry; sound; display; cd "$CORE"; exec mono ClockED.Tests.exe ;;
+        fonts; registry; sound; display; cd "$CORE"; passed=0; failed=0
+        # Each test class runs in a process of its own, as a program run of its own.
+        for class in ClockTests. ClockJobTests. NDatesTests. ConfigTests.; do
+          TEST_FILTER=$class timeout 600 mono ClockED.Tests.exe | tee "$HOME/tests.log" || true
+          counts=$(grep -E '^[0-9]+ passed, [0-9]+ failed$' "$HOME/tests.log" || echo "0 passed, 1 failed")
+          passed=$((passed + ${counts%% *})); failed=$((failed + $(echo "$counts" | awk '{print $3}')))
+        done
+        echo "$passed passed, $failed failed"; [ "$failed" = 0 ] ;;
   *) sed -n '2,8p' "$0"; exit 2 ;;
 esac

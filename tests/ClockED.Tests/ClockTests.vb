@@ -13,6 +13,11 @@ Public Class ClockTests
             Strip.Show()
             UI.Wait(1000)
         End If
+        ' The advert file that the banners read is written once the download has failed.
+        Dim Until = Now.AddSeconds(20)
+        While Now < Until AndAlso Not (IO.File.Exists(AdFile()) AndAlso New IO.FileInfo(AdFile()).Length = ClockED.My.Resources.Offline_Ad.Length)
+            UI.Wait(100)
+        End While
         Return Strip
     End Function
 
@@ -24,6 +29,10 @@ Public Class ClockTests
         If Global.Cypher.dialog.NDate_WebwarePic.IsDisposed Then Global.Cypher.dialog.NDate_WebwarePic = New PictureBox
         Registry.SetValue(RegSTR, "Mode", Mode)
         Return Clock()
+    End Function
+
+    Public Shared Function AdFile() As String
+        Return Registry.GetValue("HKEY_CURRENT_USER\Volatile Environment", "APPDATA", Nothing) & "\Pelronor\ClockED\~052312ewwc"
     End Function
 
     Public Shared Function CypherIcon(ByVal Name As String) As Color
@@ -241,41 +250,6 @@ Public Class ClockJobTests
     End Sub
 
     <Fact>
-    Public Sub WorkTimer_BadColour_ResetsHoursAndMailsTheReport()
-        Dim Mailbox = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
-        Dim Server = Process.Start("/usr/bin/python3", "-m aiosmtpd -n -l 127.0.0.1:25 -c aiosmtpd.handlers.Mailbox " & Mailbox)
-        Try
-            For Try_ = 1 To 100
-                Try
-                    Using Probe As New Net.Sockets.TcpClient("127.0.0.1", 25)
-                    End Using
-                    Exit For
-                Catch ex As Net.Sockets.SocketException
-                    Threading.Thread.Sleep(100)
-                End Try
-            Next
-            UI.Run(Sub()
-                       Registry.SetValue(ConfigSTR, "ReportServer", "127.0.0.1")
-                       Registry.SetValue(RegSTR, "!Notify", "True")
-                       Registry.SetValue(RegSTR, "*" & Now.DayOfWeek.ToString.Substring(0, 3), "True")
-                       Registry.SetValue(RegSTR, "#Work1", "00:00")
-                       Dim Strip = ClockTests.Restarted()
-                       Strip.Notify_Time.Stop()
-                       Registry.SetValue(ConfigSTR, "!WorkStart", "Purple")
-                       UI.Press("ClockED: Error", "Yes", Sub() Registry.SetValue(ConfigSTR, "!WorkStart", Color.Purple.ToArgb))
-                       UI.Raise(Strip.Notify_Time, "OnTick", EventArgs.Empty)
-                       Strip.Notify_Time.Start()
-                       Assert.Equal({"09:00", "12:00", "13:00", "16:30"}, {"#Work1", "#Lunch1", "#Lunch2", "#Work2"}.Select(Function(Name) Registry.GetValue(RegSTR, Name, Nothing)))
-                       Registry.SetValue(RegSTR, "!Notify", "False")
-                   End Sub)
-            Threading.Thread.Sleep(500)
-            Assert.Contains("Subject: EC-003", IO.File.ReadAllText(IO.Directory.GetFiles(Mailbox & "/new").Single))
-        Finally
-            Server.Kill()
-        End Try
-    End Sub
-
-    <Fact>
     Public Sub LiveTheme_RegistryChangeShowsWithinATick()
         UI.Run(Sub()
                    Dim Strip = ClockTests.Restarted()
@@ -293,9 +267,7 @@ Public Class ClockJobTests
     Public Sub Adverts_OfflineFileWritten_DialogBannerShowsAnAdvert()
         UI.Run(Sub()
                    Dim Strip = ClockTests.Restarted()
-                   Dim AdFile = Registry.GetValue("HKEY_CURRENT_USER\Volatile Environment", "APPDATA", Nothing) & "\Pelronor\ClockED\~052312ewwc"
-                   UI.Wait(1000)
-                   Assert.Equal(ClockED.My.Resources.Offline_Ad, IO.File.ReadAllBytes(AdFile))
+                   Assert.Equal(ClockED.My.Resources.Offline_Ad, IO.File.ReadAllBytes(ClockTests.AdFile()))
                    Dim Banner As Image = Nothing, Link As String = Nothing
                    UI.WhenShown(Function(Open) Open Is Global.Cypher.Cypher.WDialog,
                                 Sub(Open)

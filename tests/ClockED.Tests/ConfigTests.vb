@@ -18,9 +18,19 @@ Public Class ConfigTests
         UI.Click(Strip.ConfigBTN)
     End Sub
 
-    ''' <summary>Keeps Application.Exit, which some jobs call, from ending the tests' UI thread.</summary>
-    Private Shared Sub KeepRunning(ByVal Sender As Object, ByVal e As FormClosingEventArgs)
-        If e.CloseReason = CloseReason.ApplicationExitCall Then e.Cancel = True
+    ''' <summary>
+    ''' Runs Job with every open form refusing Application.Exit, which the job calls, so that the
+    ''' tests' UI thread goes on.
+    ''' </summary>
+    Private Shared Sub KeepRunning(ByVal Job As Action)
+        Dim Refuse As FormClosingEventHandler = Sub(Sender, e) e.Cancel = e.Cancel Or e.CloseReason = CloseReason.ApplicationExitCall
+        Dim Open = Application.OpenForms.Cast(Of Form).ToList
+        Open.ForEach(Sub(Item) AddHandler Item.FormClosing, Refuse)
+        Try
+            Job()
+        Finally
+            Open.ForEach(Sub(Item) RemoveHandler Item.FormClosing, Refuse)
+        End Try
     End Sub
 
     Private Shared Function Desktop() As String
@@ -167,12 +177,11 @@ Public Class ConfigTests
             Image.Save(Picture, Imaging.ImageFormat.Png)
         End Using
         UI.Run(Sub() InConfig(Sub(Window)
-                                  For Each Back In {New With {.Name = "Compact", .Title = "Select Compact Background"}, New With {.Name = "Full", .Title = "Select Full Background"},
-                                                    New With {.Name = "Config", .Title = "Select Configuration Utility Background"}}
-                                      Dialogs.ChooseFile(Back.Title, Picture)
-                                      Window.CustomizationOptions_Combo.SelectedItem = Back.Name
-                                      Assert.Equal(IO.File.ReadAllBytes(Picture), IO.File.ReadAllBytes(Window.UsrPref & "\" & Back.Name & "_Background.cnf"))
-                                      Assert.Equal(1, Registry.GetValue(ConfigSTR, "~" & Back.Name, Nothing))
+                                  For Each Back In {"Compact", "Full", "Config"}
+                                      Dialogs.ChooseFile(Picture)
+                                      Window.CustomizationOptions_Combo.SelectedItem = Back
+                                      Assert.Equal(IO.File.ReadAllBytes(Picture), IO.File.ReadAllBytes(Window.UsrPref & "\" & Back & "_Background.cnf"))
+                                      Assert.Equal(1, Registry.GetValue(ConfigSTR, "~" & Back, Nothing))
                                   Next
                                   Assert.Equal(Color.Purple.ToArgb, CType(Window.BackgroundImage, Bitmap).GetPixel(5, 5).ToArgb)
                               End Sub))
@@ -205,5 +214,125 @@ Public Class ConfigTests
                                   Assert.Null(Registry.GetValue(ConfigSTR, "~C&E", Nothing))
                                   Assert.False(Window.ResetKeyPress)
                               End Sub))
+    End Sub
+
+    <Fact>
+    Public Sub Package_ZipsTheThemeAndItsSettings()
+        Dim Zip = Desktop() & "/ClockED_Theme.zip"
+        UI.Run(Sub() ClockTests.Clock())
+        Registry.SetValue(ConfigSTR, "!Icon", "Ico4")
+        Registry.SetValue(ConfigSTR, "~Text", Color.Teal.ToArgb)
+        UI.Run(Sub() InConfig(Sub(Window)
+                                  IO.Directory.CreateDirectory(Window.UsrPref)
+                                  IO.File.WriteAllBytes(Window.UsrPref & "\Full_Background.cnf", {1, 2, 3})
+                                  Dim Shown = UI.Answer(DialogResult.OK)
+                                  UI.Click(Window.PackageBTN)
+                                  Assert.Equal("ClockED: Dialog: Packaging : Theme", Shown())
+                                  IO.File.Delete(Window.UsrPref & "\Full_Background.cnf")
+                              End Sub))
+        Using Archive = IO.Compression.ZipFile.OpenRead(Zip)
+            Assert.Contains("ClockED_ThemeInfo.cnf", Archive.Entries.Select(Function(Entry) Entry.Name))
+            Assert.Contains("Full_Background.cnf", Archive.Entries.Select(Function(Entry) Entry.Name))
+        End Using
+        Using Archive = IO.Compression.ZipFile.OpenRead(Zip)
+            Dim Theme As New theme_settings
+            Theme.ReadXml(Archive.GetEntry("ClockED_ThemeInfo.cnf").Open(), XmlReadMode.IgnoreSchema)
+            Dim Row As theme_settings.MainRow = Theme.Main.Rows(0)
+            Assert.Equal({"Ico4", Color.Teal.ToArgb.ToString, "1"}, {Row.Icon, Row.Text.ToString, Row.Full.ToString})
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NotifyTone_ChosenToneCopied_ButtonSwitchesItOffAndOn()
+        Dim Tone = IO.Path.Combine(IO.Path.GetTempPath(), "chime.wav")
+        Using Wave As New IO.BinaryWriter(IO.File.Create(Tone))
+            Wave.Write(Text.Encoding.ASCII.GetBytes("RIFF")) : Wave.Write(36 + 800) : Wave.Write(Text.Encoding.ASCII.GetBytes("WAVEfmt "))
+            Wave.Write(16) : Wave.Write(CShort(1)) : Wave.Write(CShort(1)) : Wave.Write(8000) : Wave.Write(16000) : Wave.Write(CShort(2)) : Wave.Write(CShort(16))
+            Wave.Write(Text.Encoding.ASCII.GetBytes("data")) : Wave.Write(800) : Wave.Write(New Byte(799) {})
+        End Using
+        Registry.SetValue(RegSTR, "!Notification Tone", "False")
+        UI.Run(Sub() InConfig(Sub(Window)
+                                  IO.Directory.CreateDirectory(Window.UsrPref)
+                                  If IO.File.Exists(Window.UsrPref & "\Tone.wav") Then IO.File.Delete(Window.UsrPref & "\Tone.wav")
+                                  Dialogs.ChooseFile(Tone)
+                                  UI.Click(Window.NotifyToneLB)
+                                  Assert.Equal(IO.File.ReadAllBytes(Tone), IO.File.ReadAllBytes(Window.UsrPref & "\Tone.wav"))
+                                  Assert.Equal("True", Registry.GetValue(RegSTR, "!Notification Tone", Nothing))
+                                  Assert.Equal(Color.SkyBlue, Window.PlayToneLBTN.BackColor)
+                                  UI.Click(Window.PlayToneLBTN)
+                                  Assert.Equal("False", Registry.GetValue(RegSTR, "!Notification Tone", Nothing))
+                                  Assert.Equal(Color.IndianRed, Window.PlayToneLBTN.BackColor)
+                                  UI.Click(Window.PlayToneLBTN)
+                                  Assert.Equal("True", Registry.GetValue(RegSTR, "!Notification Tone", Nothing))
+                              End Sub))
+    End Sub
+
+    <Fact>
+    Public Sub NotifyTone_WithoutATone_AsksForOne()
+        Registry.SetValue(RegSTR, "!Notification Tone", "False")
+        UI.Run(Sub() InConfig(Sub(Window)
+                                  If IO.File.Exists(Window.UsrPref & "\Tone.wav") Then IO.File.Delete(Window.UsrPref & "\Tone.wav")
+                                  Dim Shown = UI.Answer(DialogResult.Cancel)
+                                  UI.Click(Window.PlayToneLBTN)
+                                  Assert.Equal("ClockED: Dialog: You are required to first select a tone.", Shown())
+                              End Sub))
+    End Sub
+
+    <Fact>
+    Public Sub Location_ArrowsMoveTheClockByTen_CentreCentres_RightClickEnds()
+        Registry.SetValue(RegSTR, "Location", 300, RegistryValueKind.DWord)
+        UI.Run(Sub() InConfig(Sub(Window)
+                                  UI.Click(Window.LocationLBTN)
+                                  Assert.True(Window.Locate_LeftLBTN.Visible)
+                                  Assert.Equal("Center", Window.LocationLBTN.Text)
+                                  UI.Click(Window.Locate_LeftLBTN)
+                                  Assert.Equal(290, Registry.GetValue(RegSTR, "Location", Nothing))
+                                  UI.Click(Window.Locate_RightLBTN)
+                                  UI.Click(Window.Locate_RightLBTN)
+                                  Assert.Equal(310, Registry.GetValue(RegSTR, "Location", Nothing))
+                                  UI.Click(Window.LocationLBTN)
+                                  Assert.Equal(CInt(Math.Round(My.Computer.Screen.WorkingArea.Width / 2 - 148.5)), Registry.GetValue(RegSTR, "Location", Nothing))
+                                  UI.Click(Window.Locate_LeftLBTN, MouseButtons.Right)
+                                  Assert.Equal("Location", Window.LocationLBTN.Text)
+                                  Assert.DoesNotContain(Window.Locate_LeftLBTN, Window.Controls.Cast(Of Control))
+                              End Sub))
+    End Sub
+
+    <Fact>
+    Public Sub RunOnStartup_Shortcut_Group_Stored()
+        UI.Run(Sub() InConfig(Sub(Window)
+                                  If Window.Startup_CB.Checked Then UI.Click(Window.Startup_CB)
+                                  UI.Click(Window.Startup_CB)
+                                  Assert.Equal(Window.ProgramPath, Registry.GetValue(RunSTR, "ClockED", Nothing))
+                                  UI.Click(Window.Startup_CB)
+                                  Assert.Null(Registry.GetValue(RunSTR, "ClockED", Nothing))
+                                  Window.Shortcut_CB.Checked = True
+                                  Assert.Contains("Description=Pelronor ClockED", IO.File.ReadAllLines(Desktop() & "/ClockED.lnk"))
+                                  Window.Shortcut_CB.Checked = False
+                                  Assert.False(IO.File.Exists(Desktop() & "/ClockED.lnk"))
+                                  If Window.GroupCB.Checked Then UI.Click(Window.GroupCB)
+                                  UI.Click(Window.GroupCB)
+                                  Assert.Equal(1, Registry.GetValue(ConfigSTR, "Group", Nothing))
+                                  UI.Click(Window.GroupCB)
+                                  Assert.Equal(0, Registry.GetValue(ConfigSTR, "Group", Nothing))
+                              End Sub))
+    End Sub
+
+    <Fact>
+    Public Sub Reset_AfterConfirmation_RemovesSettingsShortcutRunValueAndUserFolder()
+        UI.Run(Sub()
+                   InConfig(Sub(Window)
+                                    If Not Window.Startup_CB.Checked Then UI.Click(Window.Startup_CB)
+                                    Window.Shortcut_CB.Checked = True
+                                    IO.Directory.CreateDirectory(Window.UsrPref)
+                                    Dim Shown = UI.Answer(DialogResult.OK)
+                                    KeepRunning(Sub() UI.Click(Window.ResetBTN))
+                                    Assert.Equal("ClockED: Confirmation: Are you sure you wish to reset ClockED?", Shown())
+                                    Assert.False(IO.Directory.Exists(Window.UsrFolder))
+                                    Assert.Null(Registry.GetValue(RunSTR, "ClockED", Nothing))
+                                    Assert.False(IO.File.Exists(Desktop() & "/ClockED.lnk"))
+                                    Assert.Null(Registry.CurrentUser.OpenSubKey("Software\Pelronor\ClockED"))
+                                End Sub)
+               End Sub)
     End Sub
 End Class

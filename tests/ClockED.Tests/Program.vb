@@ -11,7 +11,7 @@ Module Program
     Function Main() As Integer
         Using Runner = AssemblyRunner.WithoutAppDomain(Reflection.Assembly.GetExecutingAssembly().Location)
             Dim Only = Environment.GetEnvironmentVariable("TEST_FILTER")
-            If Only <> "" Then Runner.TestCaseFilter = Function(Test) Test.DisplayName.Contains(Only)
+            If Only <> "" Then Runner.TestCaseFilter = Function(Test) Only.Split("|"c).Any(Function(Part) Test.DisplayName.Contains(Part))
             Runner.OnTestStarting = Sub(Info) Console.WriteLine("Running " & Info.TestDisplayName)
             Runner.OnTestPassed = Sub(Info) Passed += 1
             Runner.OnTestFailed = Sub(Info)

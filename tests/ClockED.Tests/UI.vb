@@ -61,13 +61,13 @@ Module UI
         Raise(Target, "OnMouseUp", Args)
     End Sub
 
-    ''' <summary>Once an open form that Find picks is shown, Act runs on it.</summary>
-    Sub WhenShown(ByVal Find As Func(Of Form, Boolean), ByVal Act As Action(Of Form))
+    ''' <summary>Once an open form that Find picks is shown, Act runs on it (on each such form, with Repeat).</summary>
+    Function WhenShown(ByVal Find As Func(Of Form, Boolean), ByVal Act As Action(Of Form), Optional ByVal Repeat As Boolean = False) As Windows.Forms.Timer
         Dim Watcher As New Windows.Forms.Timer With {.Interval = 50}
         AddHandler Watcher.Tick, Sub()
                                      For Each Open As Form In Application.OpenForms
                                          If Open.Visible AndAlso Find(Open) Then
-                                             Watcher.Stop()
+                                             If Not Repeat Then Watcher.Stop()
                                              Try
                                                  Act(Open)
                                              Catch ex As Exception
@@ -79,7 +79,8 @@ Module UI
                                      Next
                                  End Sub
         Watcher.Start()
-    End Sub
+        Return Watcher
+    End Function
 
     ''' <summary>
     ''' Answers the next Cypher dialogs, in turn, with OK or Cancel; the function returns each
@@ -101,16 +102,16 @@ Module UI
         Return Function() String.Join(" | ", Shown)
     End Function
 
-    ''' <summary>Presses the button of the message box with the given caption.</summary>
-    Sub Press(ByVal Caption As String, ByVal ButtonText As String, Optional ByVal Before As Action = Nothing)
-        WhenShown(Function(Open) Open.Text = Caption,
+    ''' <summary>Presses the button of each message box with the given caption until the watcher is stopped.</summary>
+    Function Press(ByVal Caption As String, ByVal ButtonText As String, Optional ByVal Before As Action = Nothing) As Windows.Forms.Timer
+        Return WhenShown(Function(Open) Open.Text = Caption,
                   Sub(Open)
                       If Before IsNot Nothing Then Before()
                       For Each Item As Control In Open.Controls
                           If TypeOf Item Is Button AndAlso Item.Text.Replace("&", "") = ButtonText Then CType(Item, Button).PerformClick()
                       Next
-                  End Sub)
-    End Sub
+                  End Sub, True)
+    End Function
 End Module
 
 ''' <summary>Answers the file and colour dialogs that Config opens, as a person would.</summary>
@@ -124,12 +125,12 @@ Module Dialogs
         Return Nothing
     End Function
 
-    ''' <summary>Picks FileName in the next file dialog titled Title.</summary>
-    Sub ChooseFile(ByVal Title As String, ByVal FileName As String)
-        UI.WhenShown(Function(Open) Open.Text = Title,
+    ''' <summary>Picks FileName in the next file dialog.</summary>
+    Sub ChooseFile(ByVal FileName As String)
+        UI.WhenShown(Function(Open) Find(Of Label)(Open, Function(Item) Item.Text = "File name:") IsNot Nothing,
                      Sub(Open)
                          UI.Wait(700)
-                         Find(Of ComboBox)(Open, Function(Box) Box.Text = "" Or Box.Text.Contains(".")).Text = FileName
+                         Find(Of ComboBox)(Open, Function(Box) Box.DropDownStyle = ComboBoxStyle.DropDown).Text = FileName
                          Find(Of Button)(Open, Function(Item) Item.Text.Replace("&", "") = "Open").PerformClick()
                      End Sub)
     End Sub
