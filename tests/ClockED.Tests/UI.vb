@@ -61,13 +61,13 @@ Module UI
         Raise(Target, "OnMouseUp", Args)
     End Sub
 
-    ''' <summary>Once an open form that Find picks is shown, Act runs on it (on each such form, with Repeat).</summary>
-    Function WhenShown(ByVal Find As Func(Of Form, Boolean), ByVal Act As Action(Of Form), Optional ByVal Repeat As Boolean = False) As Windows.Forms.Timer
+    ''' <summary>Once an open form that Find picks is shown, Act runs on it.</summary>
+    Sub WhenShown(ByVal Find As Func(Of Form, Boolean), ByVal Act As Action(Of Form))
         Dim Watcher As New Windows.Forms.Timer With {.Interval = 50}
         AddHandler Watcher.Tick, Sub()
                                      For Each Open As Form In Application.OpenForms
                                          If Open.Visible AndAlso Find(Open) Then
-                                             If Not Repeat Then Watcher.Stop()
+                                             Watcher.Stop()
                                              Try
                                                  Act(Open)
                                              Catch ex As Exception
@@ -79,8 +79,7 @@ Module UI
                                      Next
                                  End Sub
         Watcher.Start()
-        Return Watcher
-    End Function
+    End Sub
 
     ''' <summary>
     ''' Answers the next Cypher dialogs, in turn, with OK or Cancel; the function returns each
@@ -100,17 +99,6 @@ Module UI
                 End Sub
         Next_()
         Return Function() String.Join(" | ", Shown)
-    End Function
-
-    ''' <summary>Presses the button of each message box with the given caption until the watcher is stopped.</summary>
-    Function Press(ByVal Caption As String, ByVal ButtonText As String, Optional ByVal Before As Action = Nothing) As Windows.Forms.Timer
-        Return WhenShown(Function(Open) Open.Text = Caption,
-                  Sub(Open)
-                      If Before IsNot Nothing Then Before()
-                      For Each Item As Control In Open.Controls
-                          If TypeOf Item Is Button AndAlso Item.Text.Replace("&", "") = ButtonText Then CType(Item, Button).PerformClick()
-                      Next
-                  End Sub, True)
     End Function
 End Module
 
