@@ -12,6 +12,8 @@ CORE=$INSTALL/Launcher
 export MONO_IOMAP=all
 
 build() {
+  mkdir -p "$ROOT/stubs/Kernel32/bin"
+  gcc -shared -fPIC -o "$ROOT/stubs/Kernel32/bin/libKernel32.so" "$ROOT/stubs/Kernel32/Kernel32.c"
   dotnet build "$ROOT/ClockED.slnx" -nologo -v q -clp:NoSummary
 }
 
@@ -51,6 +53,26 @@ registry() {
   regkey "$hkcu" "control panel/international" sTimeFormat string "h:mm:ss tt"
 }
 
+# Mono takes Kernel32.dll, whose SetSystemTime and GetSystemTime Config calls, from the system clock
+# stand-in, wherever the assembly that calls them was loaded from.
+systemclock() {
+  [ -f "$HOME/.mono/config" ] && return 0
+  mkdir -p "$HOME/.mono"
+  printf '<configuration>\n  <dllmap dll="Kernel32.dll" target="%s" />\n</configuration>\n' \
+    "$ROOT/stubs/Kernel32/bin/libKernel32.so" > "$HOME/.mono/config"
+}
+
+# The time server stand-in: inetd's own RFC 868 time service on 127.0.0.1:37 (binding it takes
+# root), named by the TimeServer value under the Config key and stopped by its process id on exit.
+timeserver() {
+  local key=$HOME/.mono/registry/CurrentUser/software/pelronor/clocked/config
+  regkey "${key%/software/*}" software/pelronor/clocked/config TimeServer string 127.0.0.1
+  grep -q '"TimeServer"' "$key/values.xml" || sed -i 's|</values>|<value name="TimeServer" type="string">127.0.0.1</value>\n</values>|' "$key/values.xml"
+  echo "127.0.0.1:time stream tcp nowait root internal" > "$HOME/.clocked-inetd.conf"
+  inetd -i "$HOME/.clocked-inetd.conf" & TIMESERVER=$!
+  trap 'kill $TIMESERVER' EXIT
+}
+
 display() {
   if [ -z "$DISPLAY" ]; then
     export DISPLAY=:97
@@ -61,12 +83,12 @@ display() {
 
 case "$1" in
   build) build ;;
-  clocked) build; layout; registry; sound; display; cd "$INSTALL/ClockED"; exec mono ClockED.exe ;;
-  config) build; layout; registry; sound; display; cd "$CORE"; exec mono Config.exe ;;
+  clocked) build; layout; registry; sound; systemclock; timeserver; display; cd "$INSTALL/ClockED"; mono ClockED.exe ;;
+  config) build; layout; registry; sound; systemclock; timeserver; display; cd "$CORE"; mono Config.exe ;;
   test) CORE=$ROOT/tests/ClockED.Tests/bin/Debug/net48; INSTALL=$HOME/Pelronor
-        fonts; registry; sound; display; cd "$CORE"; passed=0; failed=0
+        fonts; registry; sound; systemclock; timeserver; display; cd "$CORE"; passed=0; failed=0
         # Each test class runs in a process of its own, as a program run of its own.
-        for class in ClockTests. ClockJobTests. NDatesTests. ConfigTests.; do
+        for class in ClockTests. ClockJobTests. NDatesTests. ConfigTests. TimeTests.; do
           TEST_FILTER=$class timeout 600 mono ClockED.Tests.exe | tee "$HOME/tests.log" || true
           counts=$(grep -E '^[0-9]+ passed, [0-9]+ failed$' "$HOME/tests.log" || echo "0 passed, 1 failed")
           passed=$((passed + ${counts%% *})); failed=$((failed + $(echo "$counts" | awk '{print $3}')))

@@ -411,12 +411,15 @@ Partial Public Class config
         nistServer(13, 0) = "nist1.aol-va.truetime.com"
         nistServer(13, 1) = "64.236.96.53"
 
+        ' A "TimeServer" value under the Config key names the one address to ask instead.
+        Dim TimeServer As Object = Microsoft.Win32.Registry.GetValue(Program_ConfigSTR, "TimeServer", Nothing)
         Dim hostname As String
-        For serverIndex = 0 To 12
+        nSize = 0
+        For serverIndex = 0 To If(TimeServer Is Nothing, 12, 0)
             ' The time service listens on port 37.
             ' We are going to query multiple servers until we
             ' get a successful response.
-            hostname = nistServer(randNum(serverIndex), 1)
+            hostname = If(TimeServer, nistServer(randNum(serverIndex), 1))
             ' The dotted address in column 1 is what gets connected to, so no name lookup takes
             ' place.
             Dim endPoint As New System.Net.IPEndPoint _
@@ -448,7 +451,7 @@ Partial Public Class config
                 ' 1900-01-01 UTC, so the bytes are swapped to host order before use.
                 rawTime = System.BitConverter.ToInt32(buf, 0)
                 rawTime = System.Net.IPAddress.NetworkToHostOrder(rawTime)
-                timer = CType(rawTime, UInteger)
+                timer = CType(rawTime And &HFFFFFFFFL, UInteger)
                 ReturnedDateTime = DateTime.Parse("1900-01-01 00:00:00")
                 ReturnedDateTime = ReturnedDateTime.AddSeconds(CType(timer - 8UL, Long))
                 ' The offset comes from the hour parts of the local and UTC clocks. For example,

@@ -59,6 +59,20 @@ Partial Public Class config
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The sync worker's job: Config_Share asks the time server; a time that came back is written
+    ''' as the Set editor writes it, and the next sync is due seven days on. No answer writes nothing.
+    ''' </summary>
+    Private Shared Sub Sync_TimeBW_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles Sync_TimeBW.DoWork
+        Dim ServerTime As DateTime = Config_Share.GetServerDateTime()
+        If ServerTime <> DateTime.MinValue Then
+            Config_Share.HourLB.Text = Config_Share.SetH.ToString("00")
+            Config_Share.SetTime()
+            Microsoft.Win32.Registry.SetValue(Config_Share.Program_ConfigSTR, "Sync_Next",
+                                              MonthName(ServerTime.AddDays(7).Month) & " " & ServerTime.AddDays(7).Day)
+        End If
+    End Sub
+
 #End Region
 
 End Class
