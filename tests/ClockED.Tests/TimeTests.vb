@@ -11,8 +11,10 @@ Public Class TimeTests
     Private Const ConfigSTR As String = ClockTests.ConfigSTR
     Private Shared ReadOnly Record As String = IO.Path.Combine(Environment.GetEnvironmentVariable("HOME"), "SetSystemTime.txt")
 
+    ''' <summary>The time server is the one on this machine, even after a test removed the settings.</summary>
     Public Sub New()
         IO.File.Delete(Record)
+        Registry.SetValue(ConfigSTR, "TimeServer", "127.0.0.1")
     End Sub
 
     ''' <summary>The times recorded so far, waiting up to Seconds for one when there is none.</summary>
@@ -93,15 +95,11 @@ Public Class TimeTests
     Public Sub Sync_WithoutAnAnswer_WritesNothing()
         Registry.SetValue(ConfigSTR, "TimeServer", "127.0.0.2")
         Registry.CurrentUser.OpenSubKey("Software\Pelronor\ClockED\Config", True).DeleteValue("Sync_Next", False)
-        Try
-            UI.Run(Sub()
-                       config.Sync_Time("")
-                       Assert.Empty(Recorded(3))
-                       Assert.Null(Registry.GetValue(ConfigSTR, "Sync_Next", Nothing))
-                   End Sub)
-        Finally
-            Registry.SetValue(ConfigSTR, "TimeServer", "127.0.0.1")
-        End Try
+        UI.Run(Sub()
+                   config.Sync_Time("")
+                   Assert.Empty(Recorded(3))
+                   Assert.Null(Registry.GetValue(ConfigSTR, "Sync_Next", Nothing))
+               End Sub)
     End Sub
 
     <Fact>
