@@ -3,6 +3,8 @@
 #   ./clocked.sh build     build every part, the stand-ins and the tests
 #   ./clocked.sh clocked   start the clock (ClockED.exe)
 #   ./clocked.sh config    start the configuration window alone (Config.exe)
+#   ./clocked.sh launcher [call]  start the Launcher stand-in, alone or as the clock's host
+#   ./clocked.sh example   run the Cypher example (examples/CypherExample)
 #   ./clocked.sh test      run the built tests on Xvfb, with the HOME and MONO_REGISTRY_PATH given
 # The programs run from run/Pelronor (InstallSTR) and run/Pelronor/Launcher (CoreSTR).
 set -e
@@ -28,6 +30,7 @@ layout() {
   mkdir -p "$CORE"
   cp "$ROOT"/001_ClockED/src/bin/Debug/net48/*.{exe,dll} "$INSTALL/ClockED/"
   cp "$ROOT"/002_ClockEDConfig/src/bin/Debug/net48/*.{exe,dll} "$CORE/"
+  cp "$ROOT"/stubs/Launcher/bin/Debug/net48/Launcher.exe "$CORE/"
 }
 
 # regkey HIVE-FOLDER KEY NAME TYPE VALUE...: writes a registry key in Mono's files when it is absent.
@@ -85,14 +88,16 @@ case "$1" in
   build) build ;;
   clocked) build; layout; registry; sound; systemclock; timeserver; display; cd "$INSTALL/ClockED"; mono ClockED.exe ;;
   config) build; layout; registry; sound; systemclock; timeserver; display; cd "$CORE"; mono Config.exe ;;
+  example) build; registry; display; cd "$ROOT/examples/CypherExample/bin/Debug/net48"; mono CypherExample.exe ;;
+  launcher) build; layout; registry; sound; systemclock; timeserver; display; cd "$CORE"; mono Launcher.exe "${@:2}" ;;
   test) CORE=$ROOT/tests/ClockED.Tests/bin/Debug/net48; INSTALL=$HOME/Pelronor
         fonts; registry; sound; systemclock; timeserver; display; cd "$CORE"; passed=0; failed=0
         # Each test class runs in a process of its own, as a program run of its own.
-        for class in ClockTests. ClockJobTests. NDatesTests. ConfigTests. TimeTests.; do
+        for class in ClockTests. ClockJobTests. NDatesTests. ConfigTests. TimeTests. LauncherTests. CypherExampleTests.; do
           TEST_FILTER=$class timeout 600 mono ClockED.Tests.exe | tee "$HOME/tests.log" || true
           counts=$(grep -E '^[0-9]+ passed, [0-9]+ failed$' "$HOME/tests.log" || echo "0 passed, 1 failed")
           passed=$((passed + ${counts%% *})); failed=$((failed + $(echo "$counts" | awk '{print $3}')))
         done
         echo "$passed passed, $failed failed"; [ "$failed" = 0 ] ;;
-  *) sed -n '2,8p' "$0"; exit 2 ;;
+  *) sed -n '2,10p' "$0"; exit 2 ;;
 esac

@@ -283,26 +283,6 @@ Public Class ClockJobTests
     End Sub
 
     <Fact>
-    Public Sub TrayIcon_HidesWhileGroupedLauncherRuns()
-        Dim Fake = IO.Path.Combine(IO.Path.GetTempPath(), "Launcher")
-        IO.File.Copy("/bin/sleep", Fake, True)
-        UI.Run(Sub()
-                   Dim Strip = ClockTests.Clock()
-                   Registry.SetValue(ConfigSTR, "Group", 1)
-                   UI.Wait(300)
-                   Assert.True(Strip.ClockED_Notify.Visible)
-                   Dim Running = Process.Start(Fake, "30")
-                   UI.Wait(600)
-                   Assert.False(Strip.ClockED_Notify.Visible)
-                   Running.Kill()
-                   Running.WaitForExit()
-                   UI.Wait(600)
-                   Assert.True(Strip.ClockED_Notify.Visible)
-                   Registry.SetValue(ConfigSTR, "Group", 0)
-               End Sub)
-    End Sub
-
-    <Fact>
     Public Sub CustomBackgrounds_ShownInTheirModes()
         UI.Run(Sub()
                    Dim Folder = ClockTests.Clock().UsrPref & "\Config\"

@@ -1,0 +1,144 @@
+Imports ClockED_Config
+Imports Microsoft.Win32
+
+''' <summary>The clock with the Launcher stand-in (stubs/Launcher) in CoreSTR.</summary>
+Public Class LauncherTests
+    Private Const ConfigSTR As String = ClockTests.ConfigSTR
+
+    ''' <summary>The running Launcher processes, once Seconds have passed or one is found.</summary>
+    Private Shared Function Launchers(ByVal Seconds As Integer) As Process()
+        Dim Until = Now.AddSeconds(Seconds)
+        While Now < Until AndAlso Process.GetProcessesByName("Launcher").Length = 0
+            UI.Wait(200)
+        End While
+        Return Process.GetProcessesByName("Launcher")
+    End Function
+
+    <Fact>
+    Public Sub HelpCentre_F1AndMenu_ShowTheLaunchersMessageForClockED()
+        UI.Run(Sub()
+                   Dim Strip = ClockTests.Clock()
+                   For Each Open_ As Action In {Sub() UI.Raise(Strip, "OnKeyUp", New KeyEventArgs(Keys.F1)), Sub() Strip.ContextMenu_HC.PerformClick()}
+                       Dim Shown As String = Nothing
+                       UI.WhenShown(Function(Open) Open.Text.EndsWith("Help Centre"), Sub(Open)
+                                                                                         Shown = Open.Text
+                                                                                         Open.Close()
+                                                                                     End Sub)
+                       Open_()
+                       Assert.Equal("ClockED Help Centre", Shown)
+                   Next
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Launcher_F3AndMenuStartOne_GroupedTrayIconHidesWhileItRuns()
+        Registry.SetValue(ConfigSTR, "Group", 1)
+        UI.Run(Sub()
+                   Dim Strip = ClockTests.Clock()
+                   UI.Wait(600)
+                   Assert.True(Strip.ClockED_Notify.Visible)
+                   UI.Raise(Strip, "OnKeyUp", New KeyEventArgs(Keys.F3))
+                   Assert.Single(Launchers(20))
+                   Strip.ContextMenu_Launcher.PerformClick()
+                   UI.Wait(5000)
+                   Dim Running = Launchers(0)
+                   Try
+                       Assert.Single(Running)
+                       Assert.False(Strip.ClockED_Notify.Visible)
+                   Finally
+                       Array.ForEach(Running, Sub(Each_) Each_.Kill())
+                       Registry.SetValue(ConfigSTR, "Group", 0)
+                   End Try
+                   UI.Wait(1000)
+                   Assert.True(Strip.ClockED_Notify.Visible)
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Where the clock's context menu opens next, relative to the clock, and whether the tray
+    ''' icon was hidden then; the menu is closed once shown.
+    ''' </summary>
+    Private Shared Function MenuShown(ByVal Strip As ClockED.Main) As Func(Of (Place As Point, TrayHidden As Boolean))
+        Dim Shown As (Place As Point, TrayHidden As Boolean)
+        Dim Popup As EventHandler = Nothing
+        Popup = Sub()
+                    RemoveHandler Strip.ClockED_ContextMenu.Popup, Popup
+                    Shown.TrayHidden = Not Strip.ClockED_Notify.Visible
+                End Sub
+        AddHandler Strip.ClockED_ContextMenu.Popup, Popup
+        Dim Closer As New Windows.Forms.Timer With {.Interval = 300}
+        AddHandler Closer.Tick, Sub()
+                                    Closer.Stop()
+                                    Dim Menu As Control = GetType(Menu).GetField("Wnd", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Strip.ClockED_ContextMenu)
+                                    Shown.Place = Menu.Location - New Size(Strip.Location)
+                                    Menu.Hide()
+                                End Sub
+        Closer.Start()
+        Return Function() Shown
+    End Function
+
+    <Fact>
+    Public Sub LauncherCalls_MenuAtTheirPlaces_TitleInAMessage_ConfigOpened()
+        Dim InstallSTR As String = Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Pelronor", "InstallSTR", Nothing)
+        IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ClockED.exe"), InstallSTR & "ClockED/ClockED.exe", True)
+        UI.Run(Sub()
+                   Dim Strip = ClockTests.Clock()
+                   Dim Menu = MenuShown(Strip)
+                   Assert.Same(Strip, Global.Launcher.main.Host("ClockED_Context"))
+                   Assert.Equal((New Point(120, 200), True), Menu())
+                   Menu = MenuShown(Strip)
+                   Global.Launcher.main.Host("Launcher_NDates")
+                   Assert.Equal(New Point(120, 19), Menu().Place)
+
+                   Dim Message As String = Nothing
+                   UI.WhenShown(Function(Open) Open.GetType().Name = "MessageBoxForm", Sub(Open)
+                                                                                          Message = Open.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Open)
+                                                                                          Open.Close()
+                                                                                      End Sub)
+                   Global.Launcher.main.Host("ClockED_F")
+                   Assert.Equal(Strip.Text, Message)
+
+                   Dim Opened As Boolean
+                   UI.WhenShown(Function(Open) TypeOf Open Is config, Sub(Open)
+                                                                          Opened = True
+                                                                          Open.Close()
+                                                                      End Sub)
+                   Global.Launcher.main.Host("ClockED_Config")
+                   Assert.True(Opened)
+               End Sub)
+    End Sub
+End Class
+
+''' <summary>The Cypher example (examples/CypherExample) in a program with a form open, as its Main has.</summary>
+Public Class CypherExampleTests
+    <Fact>
+    Public Sub Example_ShowsEachDialogWithItsIconAndText_PrintsEachResult()
+        Dim Shown As New List(Of String)
+        Dim Icons = {SystemIcons.Warning, SystemIcons.Warning, SystemIcons.Information, SystemIcons.Error}
+        Dim Printed As New IO.StringWriter
+        Dim Output = Console.Out
+        UI.Run(Sub()
+                   Dim Window As New Form
+                   Window.Show()
+                   Dim Answer As Action = Nothing
+                   Answer = Sub() UI.WhenShown(Function(Open) Open Is Global.Cypher.Cypher.WDialog,
+                                               Sub(Open)
+                                                   Dim Dialog = Global.Cypher.Cypher.WDialog
+                                                   Shown.Add(Dialog.MsgLB.Text)
+                                                   Assert.Equal(Icons(Shown.Count - 1).ToBitmap.GetPixel(16, 16), CType(Dialog.MsgIconPIC.Image, Bitmap).GetPixel(16, 16))
+                                                   If Shown.Count Mod 2 = 1 Then Dialog.OK_Button.PerformClick() Else Dialog.Cancel_Button.PerformClick()
+                                                   If Shown.Count < Icons.Length Then Answer()
+                                               End Sub)
+                   Answer()
+                   Console.SetOut(Printed)
+                   Try
+                       CypherExample.Program.ShowDialogs()
+                   Finally
+                       Console.SetOut(Output)
+                       Window.Close()
+                   End Try
+               End Sub)
+        Assert.Equal({"A warning from WDialog_Show.", "Go on?", "Something to tell.", "Error Code: #0001 A fatal error occurred. Send bug report?"}, Shown)
+        Assert.Equal({"WDialog_Show: OK", "Confirm_Mode: Cancel", "Dialog_Mode: OK", "Error_Mode: Cancel"}, Printed.ToString.Split({Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries))
+    End Sub
+End Class
