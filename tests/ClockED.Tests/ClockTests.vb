@@ -306,3 +306,40 @@ Public Class ClockJobTests
                End Sub)
     End Sub
 End Class
+
+''' <summary>
+''' The work timer's error report, mailed to Debian's SMTP server (python3-aiosmtpd) on this
+''' machine, which the ReportServer value names; in a program run of its own.
+''' </summary>
+Public Class ErrorReportTests
+    <Fact>
+    Public Sub WorkTimer_BadColour_ResetsHoursAndMailsTheReport()
+        Dim Mailbox = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
+        Dim Server = Process.Start("/usr/bin/python3", "-m aiosmtpd -n -l 127.0.0.1:25 -c aiosmtpd.handlers.Mailbox " & Mailbox)
+        Try
+            Registry.SetValue(ClockTests.ConfigSTR, "ReportServer", "127.0.0.1")
+            Registry.SetValue(ClockTests.RegSTR, "!Notify", "True")
+            Registry.SetValue(ClockTests.RegSTR, "*" & Now.DayOfWeek.ToString.Substring(0, 3), "True")
+            Registry.SetValue(ClockTests.RegSTR, "#Work1", "00:00")
+            Registry.SetValue(ClockTests.ConfigSTR, "!WorkStart", "Purple")
+            Threading.Thread.Sleep(3000)
+            UI.Run(Sub()
+                       ' The light's timer ticks every millisecond, so more reports may be offered
+                       ' before the colour is mended; each is answered Yes.
+                       UI.WhenShown(Function(Open) Open.Text = "ClockED: Error",
+                                    Sub(Open)
+                                        Registry.SetValue(ClockTests.ConfigSTR, "!WorkStart", Color.Purple.ToArgb)
+                                        For Each Report In Application.OpenForms.Cast(Of Form).Where(Function(Each_) Each_.Text = "ClockED: Error").Reverse.ToList
+                                            Report.Controls.OfType(Of Button).First(Function(Item) Item.Text.Replace("&", "") = "Yes").PerformClick()
+                                        Next
+                                    End Sub)
+                       ClockTests.Clock()
+                       UI.Wait(2000)
+                   End Sub)
+            Assert.Equal({"09:00", "12:00", "13:00", "16:30"}, {"#Work1", "#Lunch1", "#Lunch2", "#Work2"}.Select(Function(Name) Registry.GetValue(ClockTests.RegSTR, Name, Nothing)))
+            Assert.Contains("Subject: EC-003", IO.File.ReadAllText(IO.Directory.GetFiles(Mailbox & "/new").First))
+        Finally
+            Server.Kill()
+        End Try
+    End Sub
+End Class
