@@ -93,7 +93,7 @@ case "$1" in
   test) CORE=$ROOT/tests/ClockED.Tests/bin/Debug/net48; INSTALL=$HOME/Pelronor
         fonts; registry; sound; systemclock; timeserver; display; cd "$CORE"; passed=0; failed=0
         # Each test class runs in a process of its own, as a program run of its own.
-        for class in ClockTests. ClockJobTests. NDatesTests. ConfigTests. TimeTests. LauncherTests. CypherExampleTests. ErrorReportTests.; do
+        for class in ClockTests. ClockJobTests. NDatesTests. ConfigTests. TimeTests. LauncherTests. CypherExampleTests. ErrorReportTests. LocateTests.; do
           TEST_FILTER=$class timeout 600 mono ClockED.Tests.exe | tee "$HOME/tests.log" || true
           counts=$(grep -E '^[0-9]+ passed, [0-9]+ failed$' "$HOME/tests.log" || echo "0 passed, 1 failed")
           passed=$((passed + ${counts%% *})); failed=$((failed + $(echo "$counts" | awk '{print $3}')))

@@ -305,6 +305,17 @@ Public Class ClockJobTests
                    End Try
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub TrayIcon_RightClickOpensTheClocksMenuAtTheMouse()
+        UI.Run(Sub()
+                   Dim Strip = ClockTests.Clock()
+                   Assert.True(Strip.ClockED_Notify.Visible)
+                   Dim Menu = UI.MenuShown(Strip)
+                   UI.Raise(Strip.ClockED_Notify, "OnMouseUp", New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0))
+                   Assert.Equal(Control.MousePosition, Menu().Place)
+               End Sub)
+    End Sub
 End Class
 
 ''' <summary>

@@ -336,3 +336,42 @@ Public Class ConfigTests
                End Sub)
     End Sub
 End Class
+
+''' <summary>Locate ends in Application.Restart, so it has a program run of its own.</summary>
+Public Class LocateTests
+    <Fact>
+    Public Sub Locate_UnpacksTheChosenTheme_WritesItsSettingsBack_Restarts()
+        Dim Theme As New theme_settings
+        Dim Row = Theme.Main.NewMainRow
+        Row.Icon = "Ico2"
+        Row.Tone = "False"
+        For Each Name In {"CColor", "CEColor", "CNColor", "Description", "FColor", "Text", "NotWork", "WorkStart", "LunchStart", "WorkEnd", "Config", "Compact", "Full"}
+            Row(Name) = If({"Config", "Compact", "Full"}.Contains(Name), 0, Color.Olive.ToArgb)
+        Next
+        Theme.Main.AddMainRow(Row)
+        Dim Zip = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName() & ".zip")
+        Using Archive = IO.Compression.ZipFile.Open(Zip, IO.Compression.ZipArchiveMode.Create), Entry = Archive.CreateEntry("ClockED_ThemeInfo.cnf").Open()
+            Theme.WriteXml(Entry)
+        End Using
+        Dim Mark = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
+        Environment.SetEnvironmentVariable("RESTART_MARK", Mark)
+        Dim UsrPref As String = Nothing
+        UI.Run(Sub()
+                   Dim Strip = ClockTests.Clock()
+                   UI.WhenShown(Function(Open) TypeOf Open Is config, Sub(Open)
+                                                                          UsrPref = CType(Open, config).UsrPref
+                                                                          Dialogs.ChooseFile(Zip)
+                                                                          UI.Answer(DialogResult.OK)
+                                                                          UI.Click(CType(Open, config).LocateBTN)
+                                                                      End Sub)
+                   UI.Click(Strip.ConfigBTN)
+               End Sub)
+        Dim Until = Now.AddSeconds(20)
+        While Now < Until AndAlso Not IO.File.Exists(Mark)
+            Threading.Thread.Sleep(100)
+        End While
+        Assert.True(IO.File.Exists(Mark))
+        Assert.True(IO.File.Exists(UsrPref & "/ClockED_ThemeInfo.cnf"))
+        Assert.Equal({"Ico2", Color.Olive.ToArgb, 0}, {Registry.GetValue(ClockTests.ConfigSTR, "!Icon", Nothing), Registry.GetValue(ClockTests.ConfigSTR, "~Text", Nothing), Registry.GetValue(ClockTests.ConfigSTR, "~Full", Nothing)})
+    End Sub
+End Class

@@ -54,39 +54,16 @@ Public Class LauncherTests
                End Sub)
     End Sub
 
-    ''' <summary>
-    ''' Where the clock's context menu opens next, relative to the clock, and whether the tray
-    ''' icon was hidden then; the menu is closed once shown.
-    ''' </summary>
-    Private Shared Function MenuShown(ByVal Strip As ClockED.Main) As Func(Of (Place As Point, TrayHidden As Boolean))
-        Dim Shown As (Place As Point, TrayHidden As Boolean)
-        Dim Popup As EventHandler = Nothing
-        Popup = Sub()
-                    RemoveHandler Strip.ClockED_ContextMenu.Popup, Popup
-                    Shown.TrayHidden = Not Strip.ClockED_Notify.Visible
-                End Sub
-        AddHandler Strip.ClockED_ContextMenu.Popup, Popup
-        Dim Closer As New Windows.Forms.Timer With {.Interval = 300}
-        AddHandler Closer.Tick, Sub()
-                                    Closer.Stop()
-                                    Dim Menu As Control = GetType(Menu).GetField("Wnd", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Strip.ClockED_ContextMenu)
-                                    Shown.Place = Menu.Location - New Size(Strip.Location)
-                                    Menu.Hide()
-                                End Sub
-        Closer.Start()
-        Return Function() Shown
-    End Function
-
     <Fact>
     Public Sub LauncherCalls_MenuAtTheirPlaces_TitleInAMessage_ConfigOpened()
         Dim InstallSTR As String = Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Pelronor", "InstallSTR", Nothing)
         IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ClockED.exe"), InstallSTR & "ClockED/ClockED.exe", True)
         UI.Run(Sub()
                    Dim Strip = ClockTests.Clock()
-                   Dim Menu = MenuShown(Strip)
+                   Dim Menu = UI.MenuShown(Strip)
                    Assert.Same(Strip, Global.Launcher.main.Host("ClockED_Context"))
                    Assert.Equal((New Point(120, 200), True), Menu())
-                   Menu = MenuShown(Strip)
+                   Menu = UI.MenuShown(Strip)
                    Global.Launcher.main.Host("Launcher_NDates")
                    Assert.Equal(New Point(120, 19), Menu().Place)
 

@@ -9,6 +9,12 @@ Module Program
     Private Passed, Failed As Integer
 
     Function Main() As Integer
+        ' A run that Application.Restart started again (see LocateTests) only leaves its mark.
+        Dim Restarted = Environment.GetEnvironmentVariable("RESTART_MARK")
+        If Restarted <> "" Then
+            IO.File.WriteAllText(Restarted, "restarted")
+            Return 0
+        End If
         Using Runner = AssemblyRunner.WithoutAppDomain(Reflection.Assembly.GetExecutingAssembly().Location)
             Dim Only = Environment.GetEnvironmentVariable("TEST_FILTER")
             If Only <> "" Then Runner.TestCaseFilter = Function(Test) Only.Split("|"c).Any(Function(Part) Test.DisplayName.Contains(Part))

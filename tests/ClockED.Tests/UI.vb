@@ -100,6 +100,29 @@ Module UI
         Next_()
         Return Function() String.Join(" | ", Shown)
     End Function
+
+    ''' <summary>
+    ''' Where the clock's context menu opens next, relative to the clock, and whether the tray
+    ''' icon was hidden then; the menu is closed once shown.
+    ''' </summary>
+    Function MenuShown(ByVal Strip As ClockED.Main) As Func(Of (Place As Point, TrayHidden As Boolean))
+        Dim Shown As (Place As Point, TrayHidden As Boolean)
+        Dim Popup As EventHandler = Nothing
+        Popup = Sub()
+                    RemoveHandler Strip.ClockED_ContextMenu.Popup, Popup
+                    Shown.TrayHidden = Not Strip.ClockED_Notify.Visible
+                End Sub
+        AddHandler Strip.ClockED_ContextMenu.Popup, Popup
+        Dim Closer As New Windows.Forms.Timer With {.Interval = 300}
+        AddHandler Closer.Tick, Sub()
+                                    Closer.Stop()
+                                    Dim Menu As Control = GetType(Menu).GetField("Wnd", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Strip.ClockED_ContextMenu)
+                                    Shown.Place = Menu.Location - New Size(Strip.Location)
+                                    Menu.Hide()
+                                End Sub
+        Closer.Start()
+        Return Function() Shown
+    End Function
 End Module
 
 ''' <summary>Answers the file and colour dialogs that Config opens, as a person would.</summary>
