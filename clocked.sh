@@ -99,5 +99,5 @@ case "$1" in
           passed=$((passed + ${counts%% *})); failed=$((failed + $(echo "$counts" | awk '{print $3}')))
         done
         echo "$passed passed, $failed failed"; [ "$failed" = 0 ] ;;
-  *) sed -n '2,10p' "$0"; exit 2 ;;
+  *) sed -n '2,9p' "$0"; exit 2 ;;
 esac
