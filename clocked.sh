@@ -79,7 +79,7 @@ timeserver() {
 display() {
   if [ -z "$DISPLAY" ]; then
     export DISPLAY=:97
-    Xvfb $DISPLAY -screen 0 1280x800x24 >/dev/null 2>&1 &
+    Xvfb $DISPLAY -screen 0 1280x800x24 -noreset >/dev/null 2>&1 &
     sleep 2
   fi
 }
@@ -94,11 +94,7 @@ case "$1" in
         fonts; registry; sound; systemclock; timeserver; display; cd "$CORE"; passed=0; failed=0
         # Each test class runs in a process of its own, as a program run of its own.
         for class in ClockTests. ClockJobTests. NDatesTests. ConfigTests. TimeTests. LauncherTests. CypherExampleTests. ErrorReportTests. LocateTests.; do
-          # Now and then Xvfb refuses a process's first connection; that run is made again once.
-          for try in 1 2; do
-            TEST_FILTER=$class timeout 600 mono ClockED.Tests.exe | tee "$HOME/tests.log" || true
-            grep -q "Could not open display" "$HOME/tests.log" || break
-          done
+          TEST_FILTER=$class timeout 600 mono ClockED.Tests.exe | tee "$HOME/tests.log" || true
           counts=$(grep -E '^[0-9]+ passed, [0-9]+ failed$' "$HOME/tests.log" || echo "0 passed, 1 failed")
           passed=$((passed + ${counts%% *})); failed=$((failed + $(echo "$counts" | awk '{print $3}')))
         done
