@@ -30,7 +30,7 @@ layout() {
   mkdir -p "$CORE"
   cp "$ROOT"/001_ClockED/src/bin/Debug/net48/*.{exe,dll} "$INSTALL/ClockED/"
   cp "$ROOT"/002_ClockEDConfig/src/bin/Debug/net48/*.{exe,dll} "$CORE/"
-  cp "$ROOT"/stubs/Launcher/bin/Debug/net48/Launcher.exe "$CORE/"
+  cp -r "$ROOT"/stubs/Launcher/bin/Debug/net48/{Launcher.exe,Resources} "$CORE/"
 }
 
 # regkey HIVE-FOLDER KEY NAME TYPE VALUE...: writes a registry key in Mono's files when it is absent.

@@ -281,14 +281,15 @@ Public Class dialog
 
         If Application.ProductName = "Launcher" Then
             ' When running as the launcher, the program name is read by reflection from the
-            ' launcher's Main type. The icon name comes from its registry config, with Ico1 as the
-            ' default.
+            ' launcher's main type, in the Launcher's folder (CoreSTR). The icon name comes from its
+            ' registry config, with Ico1 as the default.
             Dim LauncherSTR As Reflection.Assembly = Nothing, Instance As Type = Nothing, Caption = Nothing
-            LauncherSTR = System.Reflection.Assembly.LoadFrom("C:\Program Files\Pelronor\Launcher\Launcher.exe")
-            Instance = LauncherSTR.GetType("Launcher.Main")
+            Dim CoreSTR As String = Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Pelronor", "CoreSTR", "C:\Program Files\Pelronor\Launcher\")
+            LauncherSTR = System.Reflection.Assembly.LoadFrom(CoreSTR & "\Launcher.exe")
+            Instance = LauncherSTR.GetType("Launcher.main")
             Caption = Instance.InvokeMember("GetProgram", Reflection.BindingFlags.GetProperty, Type.DefaultBinder, "", New Object() {})
             IconDATA = Registry.GetValue("HKEY_CURRENT_USER\Software\Pelronor\" & Caption & "\Config", "!Icon", "Ico1")
-            Me.Icon = System.Drawing.Icon.ExtractAssociatedIcon("C:\Program Files\Pelronor\Launcher\Resources\" & IconDATA & ".ico")
+            Me.Icon = System.Drawing.Icon.ExtractAssociatedIcon(CoreSTR & "\Resources\" & IconDATA & ".ico")
             Program = Caption
         Else
             ' The dialog takes the icon of the first open form, so at least one form must already
@@ -307,7 +308,8 @@ Public Class dialog
         Me.MsgIconPIC.MaximumSize = NoSize
         Me.MsgIconPIC.Height = Me.MsgLB.Height
         Me.MaximumSize = NoSize
-        Me.Size = Me.PreferredSize
+        ' The form keeps at least its minimum size, which Mono's PreferredSize leaves out.
+        Me.Size = New Size(Math.Max(Me.PreferredSize.Width, Me.MinimumSize.Width), Math.Max(Me.PreferredSize.Height, Me.MinimumSize.Height))
         Me.Width = Me.Width - 2
         ' 68 is the label's minimum height. For example, a label 100 high becomes 110, and the
         ' form becomes 172 high.

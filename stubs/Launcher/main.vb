@@ -37,11 +37,15 @@ Public Class main
         Return Nothing
     End Function
 
+    ''' <summary>The program that the Launcher hosts, whose name the shared dialog shows.</summary>
+    Public Shared Property GetProgram As String
+
     ''' <summary>Shows ClockED's clock clone, calls Call on ClockED's Launcher class and returns the clone.</summary>
     Public Shared Function Host(ByVal [Call] As String) As Form
         Dim InstallSTR As String = Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Pelronor", "InstallSTR", Nothing)
         Dim ClockED As Type = Assembly.LoadFrom(InstallSTR & "ClockED\ClockED.exe").GetType("ClockED.Launcher")
         Dim Members = BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
+        GetProgram = ClockED.Assembly.GetName().Name
         Dim Clone As Form = ClockED.GetProperty("Launcher_ClockED_Clone", Members).GetValue(Nothing)
         Clone.Show()
         ClockED.InvokeMember([Call], Members Or BindingFlags.InvokeMethod, Nothing, Nothing, New Object() {"Launcher"})

@@ -54,10 +54,14 @@ Public Class LauncherTests
                End Sub)
     End Sub
 
-    <Fact>
-    Public Sub LauncherCalls_MenuAtTheirPlaces_TitleInAMessage_ConfigOpened()
+    ''' <summary>The Launcher stand-in loads the clock from InstallSTR\ClockED, where the installer puts it.</summary>
+    Shared Sub New()
         Dim InstallSTR As String = Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Pelronor", "InstallSTR", Nothing)
         IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ClockED.exe"), InstallSTR & "ClockED/ClockED.exe", True)
+    End Sub
+
+    <Fact>
+    Public Sub LauncherCalls_MenuAtTheirPlaces_TitleInAMessage_ConfigOpened()
         UI.Run(Sub()
                    Dim Strip = ClockTests.Clock()
                    Dim Menu = UI.MenuShown(Strip)
@@ -84,6 +88,49 @@ Public Class LauncherTests
                    Assert.True(Opened)
                End Sub)
     End Sub
+
+    ''' <summary>
+    ''' "Launcher.exe ClockED_Context" in a domain of its own, whose program is the Launcher, as when
+    ''' it runs: Exit from the menu asks in the clock's name; Cancel keeps the clock, OK ends the run.
+    ''' </summary>
+    <Fact>
+    Public Sub HostedClock_ExitFromTheMenu_AsksInTheClocksName_CancelKeeps_OKEnds()
+        Dim CoreSTR As String = Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Pelronor", "CoreSTR", Nothing)
+        Dim Hosted = AppDomain.CreateDomain("Launcher", Nothing, AppDomain.CurrentDomain.SetupInformation)
+        Hosted.DoCallBack(AddressOf ChooseExitTwice)
+        Hosted.ExecuteAssembly(IO.Path.Combine(CoreSTR, "Launcher.exe"), {"ClockED_Context"})
+        Assert.Equal("ClockED: Confirmation: Are you sure you want to exit? | ClockED: Confirmation: Are you sure you want to exit?", Hosted.GetData("Shown"))
+        Assert.Equal(True, Hosted.GetData("Kept"))
+    End Sub
+
+    ''' <summary>
+    ''' In the Launcher's domain: once the clone shows, its menu is closed and Exit chosen from it twice,
+    ''' answered Cancel, then OK. The menu opens before the Launcher's message loop runs, and Mono's menu
+    ''' loop runs no timer then, so the menu is closed and Exit chosen from another thread.
+    ''' </summary>
+    Private Shared Sub ChooseExitTwice()
+        Dim Shown = UI.Answer(DialogResult.Cancel, DialogResult.OK)
+        Dim Members = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public
+        Dim Chooser As New Threading.Thread(
+            Sub()
+                While Application.OpenForms.Count = 0
+                    Threading.Thread.Sleep(100)
+                End While
+                Dim Clone = Application.OpenForms(0)
+                Dim Menu As ContextMenu = Clone.GetType().GetProperty("ClockED_ContextMenu", Members).GetValue(Clone)
+                Threading.Thread.Sleep(1000)
+                Clone.Invoke(Sub() CType(GetType(Menu).GetField("Wnd", Members).GetValue(Menu), Control).Hide())
+                Threading.Thread.Sleep(1000)
+                Clone.BeginInvoke(Sub()
+                                      Dim ExitItem = Menu.MenuItems(Menu.MenuItems.Count - 1)
+                                      ExitItem.PerformClick()
+                                      AppDomain.CurrentDomain.SetData("Kept", Clone.Visible)
+                                      ExitItem.PerformClick()
+                                      AppDomain.CurrentDomain.SetData("Shown", Shown())
+                                  End Sub)
+            End Sub) With {.IsBackground = True}
+        Chooser.Start()
+    End Sub
 End Class
 
 ''' <summary>The Cypher example (examples/CypherExample) in a program with a form open, as its Main has.</summary>
@@ -101,7 +148,8 @@ Public Class CypherExampleTests
                    Answer = Sub() UI.WhenShown(Function(Open) Open Is Global.Cypher.Cypher.WDialog,
                                                Sub(Open)
                                                    Dim Dialog = Global.Cypher.Cypher.WDialog
-                                                   Shown.Add(Dialog.MsgLB.Text)
+                                                   ' A text whose last line lies under the banner or the buttons is marked covered.
+                                                   Shown.Add(Dialog.MsgLB.Text & If(Dialog.MsgLB.Bottom > Math.Min(Dialog.WebwareAd.Top, Dialog.OK_Button.Parent.Top), " (covered)", ""))
                                                    Assert.Equal(Icons(Shown.Count - 1).ToBitmap.GetPixel(16, 16), CType(Dialog.MsgIconPIC.Image, Bitmap).GetPixel(16, 16))
                                                    If Shown.Count Mod 2 = 1 Then Dialog.OK_Button.PerformClick() Else Dialog.Cancel_Button.PerformClick()
                                                    If Shown.Count < Icons.Length Then Answer()
