@@ -119,7 +119,6 @@
         Me.NDatesLB.ForeColor = System.Drawing.Color.DimGray
         Me.NDatesLB.ImeMode = System.Windows.Forms.ImeMode.NoControl
         Me.NDatesLB.Location = New System.Drawing.Point(110, 30)
-        Me.NDatesLB.MinimumSize = New System.Drawing.Size(13, 9)
         Me.NDatesLB.Name = "NDatesLB"
         Me.NDatesLB.Size = New System.Drawing.Size(76, 12)
         Me.NDatesLB.TabIndex = 5

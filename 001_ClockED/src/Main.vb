@@ -1120,7 +1120,7 @@ Public Class Main
         Try
 
             If e.Button = Windows.Forms.MouseButtons.Right Then
-                Me.ClockED_ContextMenu.Show(Me.Controls.Owner, Control.MousePosition)
+                Me.ClockED_ContextMenu.Show(Me.Controls.Owner, Me.PointToClient(Control.MousePosition))
             End If
         Catch Ex As Exception
 

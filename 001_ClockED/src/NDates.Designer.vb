@@ -141,7 +141,7 @@ Partial Class NDates
         'NDates
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(7.0!, 13.0!)
-        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
         Me.BackColor = System.Drawing.SystemColors.ButtonFace
         Me.ClientSize = New System.Drawing.Size(576, 223)
         Me.Controls.Add(Me.TimeSpecPicBTN)

@@ -577,9 +577,8 @@ Public Class dialog
     Public Function GetImageFromByteArray(ByVal bytes() As Byte) As Bitmap
         ' A null array returns Nothing, which clears the picture box instead of throwing.
         If (Not (bytes) Is Nothing) Then
-            ' The stream is left open because an Image built by FromStream needs its stream for as
-            ' long as the image is in use.
-            Return Image.FromStream(New IO.MemoryStream(bytes))
+            ' The image is copied into a Bitmap of its own, which paints under Mono in every picture box.
+            Return New Bitmap(Image.FromStream(New IO.MemoryStream(bytes)))
         End If
         Return Nothing
     End Function

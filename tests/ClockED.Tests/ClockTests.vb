@@ -60,6 +60,7 @@ Public Class ClockTests
                    Assert.Equal(CypherIcon("Ico3"), Strip.Icon.ToBitmap.GetPixel(8, 8))
                    Assert.Equal(Color.Navy.ToArgb, Strip.TimeLB.ForeColor.ToArgb)
                    Assert.Equal(Color.Teal.ToArgb, Strip.NDatesLB.ForeColor.ToArgb)
+                   Assert.Equal(Strip.NDatesLB.PreferredHeight, Strip.NDatesLB.Height)
                    Assert.Equal(New Point(100, 0), Strip.Location)
                    Assert.True(Strip.ClockED_Notify.Visible)
                End Sub)
@@ -313,7 +314,7 @@ Public Class ClockJobTests
                    Assert.True(Strip.ClockED_Notify.Visible)
                    Dim Menu = UI.MenuShown(Strip)
                    UI.Raise(Strip.ClockED_Notify, "OnMouseUp", New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0))
-                   Assert.Equal(Control.MousePosition, Menu().Place)
+                   Assert.Equal(Control.MousePosition, Menu().Place + New Size(Strip.Location))
                End Sub)
     End Sub
 End Class

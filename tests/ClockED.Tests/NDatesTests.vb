@@ -42,6 +42,7 @@ Public Class NDatesTests
         UI.Run(Sub() InWindow(Sub(Window)
                                   UI.Click(Window.TimeSpecPicBTN)
                                   Assert.True(Window.TimeSpecific)
+                                  Assert.True(Window.ClientRectangle.Contains(Window.DatePicker.Bounds), "The time picker lies outside the window.")
                                   Window.DatePicker.Value = Day.AddHours(14).AddMinutes(5)
                                   Assert.Equal(Day.ToString("MMMM dd, yyyy", Globalization.CultureInfo.InvariantCulture) & " 2:05 PM - [Enter Notable Date or Reminder]", Window.NDateTxt.Text)
                                   Window.NDateTxt.Text = "Call"
@@ -131,7 +132,11 @@ Public Class NDatesTests
     Public Sub AdvertBanner_ShowsAnAdvertFromCypher()
         UI.Run(Sub() InWindow(Sub(Window)
                                   Assert.Contains(Window.WebwarePic, Window.Controls.Cast(Of Control))
-                                  Assert.NotNull(Window.WebwarePic.Image)
+                                  UI.Wait(500)
+                                  ' The screen where the banner sits shows the advert's image.
+                                  Dim Seen As New Bitmap(1, 1)
+                                  Graphics.FromImage(Seen).CopyFromScreen(Window.WebwarePic.PointToScreen(New Point(20, 20)), Point.Empty, Seen.Size)
+                                  Assert.Equal(CType(Window.WebwarePic.Image, Bitmap).GetPixel(20, 20).ToArgb, Seen.GetPixel(0, 0).ToArgb)
                               End Sub))
     End Sub
 End Class
