@@ -54,6 +54,7 @@ registry() {
   regkey "$hkcu" "$explorer/user shell folders" AppData string "$HOME/AppData"
   regkey "$hkcu" "volatile environment" APPDATA string "$HOME/AppData"
   regkey "$hkcu" "control panel/international" sTimeFormat string "h:mm:ss tt"
+  regkey "$hkcu" "software/microsoft/windows/currentversion/run"
 }
 
 # Mono takes Kernel32.dll, whose SetSystemTime and GetSystemTime Config calls, from the system clock

@@ -541,7 +541,7 @@ Partial Public Class config
                     ' Delete settings in the Registry.
                     Registry.CurrentUser.DeleteSubKeyTree("Software\Pelronor\" & Program)
                     ' Delete startup reference.
-                    Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run", True).DeleteValue(Program)
+                    Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run", True).DeleteValue(Program, False)
                     ' Delete UsrFolder
                     FileIO.FileSystem.DeleteDirectory(UsrFolder, FileIO.DeleteDirectoryOption.DeleteAllContents)
                 End If

@@ -52,7 +52,7 @@ Partial Public Class config
                         DefaultColor()
                         ' Cancel, or an OK with Chartreuse, shows "Invalid color." and re-runs
                         ' this handler, which reopens the colour dialog.
-                        If WorkStage_Color.ShowDialog = DialogResult.OK And Not WorkStage_Color.Color = Color.Chartreuse Then
+                        If WorkStage_Color.ShowDialog = DialogResult.OK And Not WorkStage_Color.Color.ToArgb = Color.Chartreuse.ToArgb Then
                             My.Computer.Registry.SetValue(Program_ConfigSTR, "~" & CustomizationOptions_Combo.Text, WorkStage_Color.Color.ToArgb)
                         Else
                             PresetMode_Text("#1006C", 3, "Invalid color.")
@@ -129,7 +129,7 @@ Partial Public Class config
                 ElseIf CustomizationOptions_Combo.Text = "Full Color" Then
                     Try
                         DefaultColor()
-                        If WorkStage_Color.ShowDialog = DialogResult.OK And Not WorkStage_Color.Color = Color.Chartreuse Then
+                        If WorkStage_Color.ShowDialog = DialogResult.OK And Not WorkStage_Color.Color.ToArgb = Color.Chartreuse.ToArgb Then
                             My.Computer.Registry.SetValue(Program_ConfigSTR, "~" & CustomizationOptions_Combo.Text, WorkStage_Color.Color.ToArgb)
                         Else
                             PresetMode_Text("#1006C", 3, "Invalid color.")

@@ -201,7 +201,8 @@ Public Class ConfigTests
                                       Assert.Equal(Color.FromArgb(255, 10, 20, 30 + i).ToArgb, Registry.GetValue(ConfigSTR, Names(i), Nothing))
                                   Next
                                   Assert.Equal(Color.FromArgb(255, 10, 20, 35).ToArgb, Window.Startup_CB.ForeColor.ToArgb)
-                                  Dialogs.ChooseColour(Window.WorkStage_Color, Color.Chartreuse)
+                                  ' Chartreuse as the colour dialog returns it, without the colour's name.
+                                  Dialogs.ChooseColour(Window.WorkStage_Color, Color.FromArgb(127, 255, 0))
                                   Dim Shown = UI.Answer(DialogResult.OK)
                                   Dialogs.ChooseColour(Window.WorkStage_Color, Color.Gold)
                                   Window.CustomizationOptions_Combo.SelectedItem = "Full Color"
@@ -319,21 +320,23 @@ Public Class ConfigTests
     End Sub
 
     <Fact>
-    Public Sub Reset_AfterConfirmation_RemovesSettingsShortcutRunValueAndUserFolder()
-        UI.Run(Sub()
-                   InConfig(Sub(Window)
-                                    If Not Window.Startup_CB.Checked Then UI.Click(Window.Startup_CB)
-                                    Window.Shortcut_CB.Checked = True
-                                    IO.Directory.CreateDirectory(Window.UsrPref)
-                                    Dim Shown = UI.Answer(DialogResult.OK)
-                                    KeepRunning(Sub() UI.Click(Window.ResetBTN))
-                                    Assert.Equal("ClockED: Confirmation: Are you sure you wish to reset ClockED?", Shown())
-                                    Assert.False(IO.Directory.Exists(Window.UsrFolder))
-                                    Assert.Null(Registry.GetValue(RunSTR, "ClockED", Nothing))
-                                    Assert.False(IO.File.Exists(Desktop() & "/ClockED.lnk"))
-                                    Assert.Null(Registry.CurrentUser.OpenSubKey("Software\Pelronor\ClockED"))
-                                End Sub)
-               End Sub)
+    Public Sub Reset_AfterConfirmation_RemovesSettingsShortcutRunValueAndUserFolder_WithOrWithoutARunValue()
+        For Each Startup In {True, False}
+            UI.Run(Sub()
+                       InConfig(Sub(Window)
+                                        If Window.Startup_CB.Checked <> Startup Then UI.Click(Window.Startup_CB)
+                                        Window.Shortcut_CB.Checked = True
+                                        IO.Directory.CreateDirectory(Window.UsrPref)
+                                        Dim Shown = UI.Answer(DialogResult.OK)
+                                        KeepRunning(Sub() UI.Click(Window.ResetBTN))
+                                        Assert.Equal("ClockED: Confirmation: Are you sure you wish to reset ClockED?", Shown())
+                                        Assert.False(IO.Directory.Exists(Window.UsrFolder))
+                                        Assert.Null(Registry.GetValue(RunSTR, "ClockED", Nothing))
+                                        Assert.False(IO.File.Exists(Desktop() & "/ClockED.lnk"))
+                                        Assert.Null(Registry.CurrentUser.OpenSubKey("Software\Pelronor\ClockED"))
+                                    End Sub)
+                   End Sub)
+        Next
     End Sub
 End Class
 
