@@ -98,7 +98,9 @@ Public Class LauncherTests
         Dim CoreSTR As String = Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Pelronor", "CoreSTR", Nothing)
         Dim Hosted = AppDomain.CreateDomain("Launcher", Nothing, AppDomain.CurrentDomain.SetupInformation)
         Hosted.DoCallBack(AddressOf ChooseExitTwice)
-        Hosted.ExecuteAssembly(IO.Path.Combine(CoreSTR, "Launcher.exe"), {"ClockED_Context"})
+        ' Named as the programs load it, so that Mono, which keeps images by the name they were
+        ' loaded under, gives the dialog the same Launcher that runs.
+        Hosted.ExecuteAssembly(CoreSTR & "\Launcher.exe", {"ClockED_Context"})
         Assert.Equal("ClockED: Confirmation: Are you sure you want to exit? | ClockED: Confirmation: Are you sure you want to exit?", Hosted.GetData("Shown"))
         Assert.Equal(True, Hosted.GetData("Kept"))
     End Sub
