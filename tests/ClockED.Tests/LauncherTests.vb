@@ -121,7 +121,7 @@ Public Class LauncherTests
                 Dim Clone = Application.OpenForms(0)
                 Dim Menu As ContextMenu = Clone.GetType().GetProperty("ClockED_ContextMenu", Members).GetValue(Clone)
                 Threading.Thread.Sleep(1000)
-                Clone.Invoke(Sub() CType(GetType(Menu).GetField("Wnd", Members).GetValue(Menu), Control).Hide())
+                Clone.Invoke(Sub() UI.MenuWindow(Menu).Hide())
                 Threading.Thread.Sleep(1000)
                 Clone.BeginInvoke(Sub()
                                       Dim ExitItem = Menu.MenuItems(Menu.MenuItems.Count - 1)

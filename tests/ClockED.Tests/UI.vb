@@ -101,6 +101,11 @@ Module UI
         Return Function() String.Join(" | ", Shown)
     End Function
 
+    ''' <summary>The window in which Mono shows an open context menu.</summary>
+    Function MenuWindow(ByVal Context As ContextMenu) As Control
+        Return GetType(Menu).GetField("Wnd", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Context)
+    End Function
+
     ''' <summary>
     ''' Where the clock's context menu opens next, relative to the clock, and whether the tray
     ''' icon was hidden then; the menu is closed once shown.
@@ -116,7 +121,7 @@ Module UI
         Dim Closer As New Windows.Forms.Timer With {.Interval = 300}
         AddHandler Closer.Tick, Sub()
                                     Closer.Stop()
-                                    Dim Menu As Control = GetType(Menu).GetField("Wnd", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Strip.ClockED_ContextMenu)
+                                    Dim Menu = MenuWindow(Strip.ClockED_ContextMenu)
                                     Shown.Place = Menu.Location - New Size(Strip.Location)
                                     Menu.Hide()
                                 End Sub
