@@ -173,7 +173,7 @@ Public Class Main
     End Sub
     Public Sub SetColor()
         Try
-            Registry.CurrentUser.CreateSubKey("Software\Pelronor\" & ConfigSTR2)
+            Registry.CurrentUser.CreateSubKey("Software\Pelronor\" & ConfigSTR2).Close()
             If My.Computer.Registry.GetValue(ConfigSTR, "~Full Color", Nothing) = 0 Then
                 My.Computer.Registry.SetValue(ConfigSTR, "~Full Color", Drawing.Color.DimGray.ToArgb)
                 FullText = My.Computer.Registry.GetValue(ConfigSTR, "~Full Color", Drawing.Color.DimGray.ToArgb)
@@ -642,6 +642,7 @@ Public Class Main
         AdURL = Nothing
         InitializeComponent()
         Essential_1()
+        Essential_2()
         If My.Computer.Registry.GetValue(ConfigSTR, "~Icon", Nothing) = Nothing Then
             My.Computer.Registry.SetValue(ConfigSTR, "~Icon", 1, RegistryValueKind.DWord)
             My.Computer.Registry.SetValue(ConfigSTR, "!Icon", "Ico2")
@@ -724,6 +725,8 @@ Public Class Main
             If DayIndicatorLB.Text <> Nothing Then
                 If CDbl(TimeLB.Text) > 12 Then
                     TimeLB.Text = CDbl(TimeLB.Text) - 12
+                ElseIf CDbl(TimeLB.Text) = 0 Then
+                    TimeLB.Text = 12
                 End If
             End If
             TimeLB.Text = TimeLB.Text & ":"
@@ -872,8 +875,8 @@ Public Class Main
             Catch AG As Exception
             End Try
             ThemeUpdate()
-            If My.Computer.Registry.GetValue(RegSTR, "!Notification Tone", "False") = "True" Then
-                Tone_Time.Enabled = True
+            If My.Computer.Registry.GetValue(RegSTR, "!Notification Tone", "False") <> "True" Then
+                Tone_Time.Enabled = False
             End If
             Try
                 If My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\Pelronor\ClockED", "Argument", Nothing) = "/C" Then
@@ -894,13 +897,16 @@ Public Class Main
         Try
             WorkNotification()
             If ClockStyle.StartsWith("h") Then
-                If DayIndicatorLB.Text = "▫" Then
+                If DayIndicatorLB.Text = "▫" And Not TimeLB.Text.StartsWith("12") Then
                     Time = TimeLB.Text
                 Else
                     Dim CH, CM, CS As String
                     CH = DateTime.Now.Hour.ToString
                     CM = DateTime.Now.Minute.ToString
                     CS = DateTime.Now.Second.ToString
+                    If CH < 10 Then
+                        CH = 0 & CH
+                    End If
                     If CM < 10 Then
                         CM = 0 & CM
                     End If
@@ -923,7 +929,7 @@ Public Class Main
                         RGB = My.Computer.Registry.GetValue(ConfigSTR, "!LunchStart", Drawing.Color.SkyBlue.ToArgb)
                         WorkNotifyLB.ForeColor = Drawing.Color.FromArgb(RGB)
                     End If
-                    Lunch = My.Computer.Registry.GetValue(RegSTR, "#Lunch2", "12:00")
+                    Lunch = My.Computer.Registry.GetValue(RegSTR, "#Lunch2", "13:00")
                     If Time >= Lunch Then
                         RGB = My.Computer.Registry.GetValue(ConfigSTR,
                                                                            "!WorkStart", Drawing.Color.Purple.ToArgb)
@@ -1216,7 +1222,7 @@ Public Class Main
         PFC_1st = New Text.PrivateFontCollection()
         PFC_1st.AddFontFile(CreateFontSTR & "verdanab.ttf")
         FirstTierCon = PFC_1st.Families(0)
-        Return New Font(SecondTierCon, 9.75, FontStyle.Bold, GraphicsUnit.Pixel)
+        Return New Font(FirstTierCon, 9.75, FontStyle.Bold, GraphicsUnit.Pixel)
     End Function
     Public Sub LoadFonts()
         Try

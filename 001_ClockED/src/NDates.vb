@@ -157,14 +157,17 @@ Public Class NDates
             ' "h".
             If Main.ClockStyle.StartsWith("h") Then
                 IndicateStr = " "
-                If DatePicker.Value.Hour < 12 Then
+                If DatePicker.Value.Hour = 0 Then
+                    HourInt = 12
+                    IndicateStr = IndicateStr & "AM"
+                ElseIf DatePicker.Value.Hour < 12 Then
                     IndicateStr = IndicateStr & "AM"
                 ElseIf DatePicker.Value.Hour = 12 Then
                     IndicateStr = IndicateStr & "PM"
                 ElseIf DatePicker.Value.Hour > 12 Then
                     ' The hour is shifted only after CompleteTLB is built, so the file name keeps
                     ' the 24-hour value. For example, 14:05 gives the file "14.05 05-13" but the
-                    ' text "2:05 PM". Hour 0 is left as "00" with AM.
+                    ' text "2:05 PM". Hour 0 is shown as 12 with AM.
                     HourInt = HourInt - 12
                     IndicateStr = IndicateStr & "PM"
                 End If
@@ -242,6 +245,7 @@ Public Class NDates
                 If My.Computer.Network.Ping("http://pelronor.com/") Then
                     Main.NetAvail.Checked = True
                 ElseIf My.Computer.Network.Ping("Http://pelronor.com/") Then
+                    Main.NetAvail.Checked = True
                 Else
                     Main.NetAvail.Checked = False
                 End If
@@ -377,7 +381,7 @@ Public Class NDates
             ' and the edit still counts as unsaved.
             Changes = False
         Catch ex As Exception
-
+            Main.PresetMode_Text("1014", 3, "The Notable Date could not be saved.")
         End Try
     End Sub
 
@@ -808,7 +812,13 @@ Public Class NDates
                 End If
             End If
         Else
-            ' HourInt and MinuteInt here are the values left by the last SetTimeInt call.
+            ' The file name takes the picker's 24-hour hour, as SetTimeInt builds it; HourInt may
+            ' hold the 12-hour one shown. MinuteInt is the value left by the last SetTimeInt call.
+            If DatePicker.Value.Hour < 10 Then
+                HourInt = 0 & DatePicker.Value.Hour
+            Else
+                HourInt = DatePicker.Value.Hour
+            End If
             CompleteTLB = Main.UsrPref & "\NDates\" & HourInt & "." & MinuteInt & " " & MonthInt & "-" & DayInt
 
             If My.Computer.FileSystem.FileExists(CompleteTLB) Then

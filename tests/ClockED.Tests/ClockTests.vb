@@ -197,7 +197,7 @@ Public Class ClockJobTests
                    Registry.SetValue(ConfigSTR, "~C&NDates", Color.DimGray.ToArgb)
                    Dim Strip = ClockTests.Restarted()
                    ForgetSeen()
-                   Registry.SetValue(RegSTR, "!Notification Tone", "False")
+                   Registry.SetValue(RegSTR, "!Notification Tone", "True")
                    Dim Note = WriteNote(Strip.UsrPref, Today, "Pay rent")
                    Try
                        Dim Colours As New HashSet(Of Integer)

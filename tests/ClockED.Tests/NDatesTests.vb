@@ -33,6 +33,12 @@ Public Class NDatesTests
                                   Window.NDateTxt.Text = "Dentist"
                                   UI.Click(Window.SavePicBTN)
                                   Assert.Equal("Dentist", IO.File.ReadAllText(NoteFile(Day)))
+                                  ' A note that cannot be written is reported.
+                                  IO.Directory.CreateDirectory(NoteFile(Day.AddDays(1)))
+                                  Window.DatePicker.Value = Day.AddDays(1)
+                                  Dim Shown = UI.Answer(DialogResult.OK)
+                                  UI.Click(Window.SavePicBTN)
+                                  Assert.Equal("ClockED: Error: Error Code: #1014 - The Notable Date could not be saved.", Shown())
                               End Sub))
     End Sub
 
@@ -48,6 +54,14 @@ Public Class NDatesTests
                                   Window.NDateTxt.Text = "Call"
                                   UI.Click(Window.SavePicBTN)
                                   Assert.Equal("Call", IO.File.ReadAllText(NoteFile(Day, "14.05 ")))
+                                  ' The confirmation offers the changed text for the same file.
+                                  Window.NDateTxt.Text = "Call back"
+                                  Dim Shown = UI.Answer(DialogResult.OK)
+                                  Window.ConfirmMethod()
+                                  Assert.Equal("ClockED: Dialog: Save NDate?", Shown())
+                                  Assert.Equal("Call back", IO.File.ReadAllText(NoteFile(Day, "14.05 ")))
+                                  Window.DatePicker.Value = Day.AddMinutes(5)
+                                  Assert.Equal(Day.ToString("MMMM dd, yyyy", Globalization.CultureInfo.InvariantCulture) & " 12:05 AM - [Enter Notable Date or Reminder]", Window.NDateTxt.Text)
                                   UI.Click(Window.TimeSpecPicBTN)
                               End Sub))
     End Sub
