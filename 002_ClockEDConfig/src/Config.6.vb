@@ -190,7 +190,8 @@ Partial Public Class config
         End If
         Label1 = New Label()
         With Label1
-            .Text = .Location = New Point(155, 73)
+            .Text = TimeFormat
+            .Location = New Point(155, 73)
         End With
         Controls.Add(Label1)
     End Sub

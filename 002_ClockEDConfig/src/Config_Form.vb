@@ -265,18 +265,19 @@ Partial Public Class config
     End Sub
 
     Private Sub HMSNumeric_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles HMSNumeric.KeyUp
-        ' Tab commits the spinner value to the field whose label is bold. It then selects the next
-        ' field in the cycle hour, minute, second, hour.
+        ' Tab commits the spinner value to the time field whose label is bold (in the date view the
+        ' spinner has already stored it). It then selects the next field in the cycle hour, minute,
+        ' second, hour.
         If e.KeyCode = Keys.Tab Then
             e.SuppressKeyPress = True
             If HourLB.Font.Style = FontStyle.Bold Then
-                SetH = HMSNumeric.Value
+                If DateTimeLB.Text = "Time" Then SetH = HMSNumeric.Value
                 MinuteLB_Click()
             ElseIf MinuteLB.Font.Style = FontStyle.Bold Then
-                SetM = HMSNumeric.Value
+                If DateTimeLB.Text = "Time" Then SetM = HMSNumeric.Value
                 SecondLB_Click()
             ElseIf SecondLB.Font.Style = FontStyle.Bold Then
-                SetS = HMSNumeric.Value
+                If DateTimeLB.Text = "Time" Then SetS = HMSNumeric.Value
                 HourLB_Click()
             End If
             ' Selecting all digits lets the next keystroke replace the value. For example, 45
@@ -440,8 +441,8 @@ Partial Public Class config
             Exit For
         Next
 
-        ' Only a 4-byte reply is decoded. Any other size returns DateTime.MinValue and leaves the
-        ' Set fields as they were.
+        ' Only a 4-byte reply is decoded. Any other size, or a reply that does not decode, returns
+        ' DateTime.MinValue and leaves the Set fields as they were.
         If nSize = 4 Then
             Try
                 Dim differenceRequired As Double
@@ -454,9 +455,9 @@ Partial Public Class config
                 timer = CType(rawTime And &HFFFFFFFFL, UInteger)
                 ReturnedDateTime = DateTime.Parse("1900-01-01 00:00:00")
                 ReturnedDateTime = ReturnedDateTime.AddSeconds(CType(timer - 8UL, Long))
-                ' The offset comes from the hour parts of the local and UTC clocks. For example,
-                ' local 14:xx and UTC 12:xx give +2 hours.
-                differenceRequired = DateTime.Now.Hour - DateTime.UtcNow.Hour
+                ' The offset is the local zone's offset from UTC, in hours. For example, UTC+5:30
+                ' gives 5.5.
+                differenceRequired = DateTimeOffset.Now.Offset.TotalHours
                 ReturnedDateTime = ReturnedDateTime.AddHours(differenceRequired)
                 SetH = ReturnedDateTime.Hour
                 SetM = ReturnedDateTime.Minute
@@ -465,7 +466,7 @@ Partial Public Class config
                 SetDD = ReturnedDateTime.Day
                 SetYYYY = ReturnedDateTime.Year
             Catch
-                GetServerDateTime()
+                ReturnedDateTime = DateTime.MinValue
             End Try
         End If
         Return ReturnedDateTime

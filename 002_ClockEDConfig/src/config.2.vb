@@ -43,6 +43,13 @@ Partial Public Class config
                 ' becomes 12.
                 SetH -= 2
             End If
+            ' The day before the first of a month is the last day of the month before.
+            If SetDD = 0 Then
+                Dim DayBefore As Date = New Date(SetYYYY, SetMM, 1).AddDays(-1)
+                SetYYYY = DayBefore.Year
+                SetMM = DayBefore.Month
+                SetDD = DayBefore.Day
+            End If
             ' Convert.ToUInt16 throws OverflowException on a negative part, and the empty Catch
             ' then skips both SetSystemTime and the label update, leaving the clock unchanged.
             st.setYYYY = Convert.ToUInt16(SetYYYY)

@@ -115,8 +115,12 @@ Partial Public Class config
                         End If
                     End If
                     ' If tone is found.
-                    My.Computer.Registry.SetValue(ProgramSTR, "!Notification Tone", "True")
-                    .BackColor = Drawing.Color.SkyBlue
+                    If FileIO.FileSystem.FileExists(UsrPref & "\Tone.wav") Then
+                        My.Computer.Registry.SetValue(ProgramSTR, "!Notification Tone", "True")
+                        .BackColor = Drawing.Color.SkyBlue
+                    Else
+                        .BackColor = Drawing.Color.IndianRed
+                    End If
                 ElseIf .BackColor = Drawing.Color.SteelBlue Then
                     My.Computer.Registry.SetValue(ProgramSTR, "!Notification Tone", "False")
                     .BackColor = Drawing.Color.IndianRed
@@ -435,13 +439,14 @@ Partial Public Class config
                 FileIO.FileSystem.DeleteFile(Shortcut_Path)
             End If
         Catch ex As Exception
-            ' Changing Checked raises CheckedChanged again, so this handler re-enters and attempts
-            ' the opposite action.
+            ' The box goes back to its state before the change, without running this handler again.
+            RemoveHandler Shortcut_CB.CheckedChanged, AddressOf Shortcut_CB_CheckedChanged
             If Shortcut_CB.Checked Then
                 Shortcut_CB.Checked = False
             Else
                 Shortcut_CB.Checked = True
             End If
+            AddHandler Shortcut_CB.CheckedChanged, AddressOf Shortcut_CB_CheckedChanged
 
         End Try
 

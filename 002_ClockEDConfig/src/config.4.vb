@@ -35,9 +35,9 @@ Partial Public Class config
         ' the middle of a sequence from advancing the stage.
         If WorkMTB.Text = "i.e. 09:00" Or WorkMTB.Text = "You're Done!" Then
             WorkStage += 1
+            WorkMTB.Mask = Nothing
             WorkMTB.Text = "Work Start"
             WorkMTB.TextAlign = HorizontalAlignment.Right
-            WorkMTB.Mask = "90:00"
         End If
     End Sub
 
@@ -61,8 +61,8 @@ Partial Public Class config
         ' This closes the date/time editor and the icon picker before the time entry is handled.
         Side = 1 : BridgeFX() : Side = 2 : BridgeFX()
         ' Only a complete entry is accepted: five characters with no blanks left in the "90:00"
-        ' mask. Suppressing the key keeps Enter from reaching the box.
-        If e.KeyCode = Keys.Enter And WorkMTB.Text.Contains(" ") = False And WorkMTB.TextLength = 5 Then
+        ' mask, and minutes up to 59. Suppressing the key keeps Enter from reaching the box.
+        If e.KeyCode = Keys.Enter And WorkMTB.Text.Contains(" ") = False And WorkMTB.TextLength = 5 And Mid(WorkMTB.Text, 4) <= "59" Then
             e.SuppressKeyPress = True
             ' The limit is an ordinal string comparison on a fixed five-character value, so hours
             ' past 23 are refused. For example, "24:00" stays in the box and the stage does not
@@ -107,7 +107,7 @@ Partial Public Class config
                 Next
                 WorkdaySLC.Enabled = True : WorkdaySLC.Visible = True
             End If
-        ElseIf e.KeyCode <> Keys.Enter And WorkMTB.Text = "Work Start" Or WorkMTB.Text = "Lunch Start" Or WorkMTB.Text = "Lunch End" Or WorkMTB.Text = "Work End" Then
+        ElseIf e.KeyCode <> Keys.Enter And (WorkMTB.Text = "Work Start" Or WorkMTB.Text = "Lunch Start" Or WorkMTB.Text = "Lunch End" Or WorkMTB.Text = "Work End") Then
             ' The first key on a prompt word clears it and puts the mask back, so typing starts on
             ' an empty field.
             WorkMTB.Text = "" : WorkMTB.Mask = "90:00"

@@ -100,7 +100,7 @@ Public Class ConfigTests
                                   UI.Click(Window.WorkTimer_CB)
                                   Assert.Equal("True", Registry.GetValue(RegSTR, "!Notify", Nothing))
                                   UI.Click(Window.WorkMTB)
-                                  Assert.Equal("90:00", Window.WorkMTB.Mask)
+                                  Assert.Equal("Work Start", Window.WorkMTB.Text)
                                   Dim Stages = {"#Work1", "#Lunch1", "#Lunch2", "#Work2"}
                                   Dim Times = {"08:30", "12:15", "13:00", "17:45"}
                                   For Stage = 0 To 3
@@ -276,6 +276,8 @@ Public Class ConfigTests
                                   Dim Shown = UI.Answer(DialogResult.Cancel)
                                   UI.Click(Window.PlayToneLBTN)
                                   Assert.Equal("ClockED: Dialog: You are required to first select a tone.", Shown())
+                                  Assert.Equal("False", Registry.GetValue(RegSTR, "!Notification Tone", Nothing))
+                                  Assert.Equal(Color.IndianRed, Window.PlayToneLBTN.BackColor)
                               End Sub))
     End Sub
 
@@ -309,6 +311,11 @@ Public Class ConfigTests
                                   Assert.Null(Registry.GetValue(RunSTR, "ClockED", Nothing))
                                   Window.Shortcut_CB.Checked = True
                                   Assert.Contains("Description=Pelronor ClockED", IO.File.ReadAllLines(Desktop() & "/ClockED.lnk"))
+                                  Window.Shortcut_CB.Checked = False
+                                  Assert.False(IO.File.Exists(Desktop() & "/ClockED.lnk"))
+                                  ' A shortcut removed by hand is not made again when the box is cleared.
+                                  Window.Shortcut_CB.Checked = True
+                                  IO.File.Delete(Desktop() & "/ClockED.lnk")
                                   Window.Shortcut_CB.Checked = False
                                   Assert.False(IO.File.Exists(Desktop() & "/ClockED.lnk"))
                                   If Window.GroupCB.Checked Then UI.Click(Window.GroupCB)

@@ -73,6 +73,23 @@ Public Class TimeTests
                                               Dim Times = Recorded()
                                               Assert.Single(Times)
                                               Assert.InRange(Times(0), New DateTime(2030, 3, 9, 12, 30, 0), New DateTime(2030, 3, 9, 12, 30, 10))
+
+                                              ' 00:30 on the first of a month is 22:30 on the day before; Tab in the date view changes no time.
+                                              IO.File.Delete(Record)
+                                              UI.Click(Window.SetBTN)
+                                              Window.HMSNumeric.Value = 0
+                                              UI.Click(Window.MinuteLB)
+                                              Window.HMSNumeric.Value = 30
+                                              UI.Click(Window.DateTimeLB)
+                                              Window.HMSNumeric.Value = 3
+                                              UI.Raise(Window.HMSNumeric, "OnKeyUp", New KeyEventArgs(Keys.Tab))
+                                              Window.HMSNumeric.Value = 1
+                                              UI.Click(Window.SecondLB)
+                                              Window.HMSNumeric.Value = 2030
+                                              UI.Click(Window.DateTimeLB)
+                                              UI.Answer(DialogResult.OK)
+                                              UI.Click(Window.SetBTN)
+                                              Assert.InRange(Recorded().Single, New DateTime(2030, 2, 28, 22, 30, 0), New DateTime(2030, 2, 28, 22, 30, 10))
                                           End Sub))
     End Sub
 
@@ -89,6 +106,21 @@ Public Class TimeTests
                                               UI.Click(Window.SynchronizeCB)
                                               Assert.Equal({Nothing, Nothing}, {Registry.GetValue(ConfigSTR, "Sync", Nothing), Registry.GetValue(ConfigSTR, "Sync_Next", Nothing)})
                                           End Sub))
+    End Sub
+
+    <Fact>
+    Public Sub Sync_InAZoneHalfAnHourOff_TakesTheWholeOffset()
+        Environment.SetEnvironmentVariable("TZ", "Asia/Kolkata")
+        TimeZoneInfo.ClearCachedData()
+        Try
+            UI.Run(Sub()
+                       config.Sync_Time("")
+                       AssertSynced()
+                   End Sub)
+        Finally
+            Environment.SetEnvironmentVariable("TZ", Nothing)
+            TimeZoneInfo.ClearCachedData()
+        End Try
     End Sub
 
     <Fact>
