@@ -129,10 +129,11 @@ Public Class Cypher
         Dim AdURLBytes() As Byte = Nothing
 
         If Program = "ClockED" Then
-            ' A byte array is stored as REG_BINARY, here holding UTF-16 text.
+            ' A byte array is stored as REG_BINARY, here holding UTF-16 text. Another program has
+            ' no advert address, and nothing is stored.
             AdURLBytes = System.Text.Encoding.Unicode.GetBytes("http://ads.example/wh/clocked.exml")
+            Registry.SetValue("HKEY_CURRENT_USER\Software\Pelronor\" & Program, "AdURL", AdURLBytes)
         End If
-        Registry.SetValue("HKEY_CURRENT_USER\Software\Pelronor\" & Program, "AdURL", AdURLBytes)
         Return Nothing
     End Function
 #End Region

@@ -70,8 +70,8 @@ Public Class dialog
         ElseIf Mode = DialogMode.Del_Custom_Mode Then 'Reserve for messages objects that that cannot be deleted or need to be cleared and be replaced
             DelCust_SubMD()
         ElseIf Mode = DialogMode.Dialog_Mode Then
-            DialogMD()
             MsgLB.Text = Text
+            DialogMD()
         ElseIf Mode = DialogMode.Error_Mode Then
             ' This mode ignores Text and builds its message from ErrorCD.
             ErrorMD()
@@ -180,9 +180,9 @@ Public Class dialog
             CustObject = CustObject & " Color"
         End If
         DelCustCD = ("Deleting : " & CustObject)
-        ' The length measured is the text in the label before DelCustCD replaces it. At 40
-        ' characters or more the font is 8.5 pt, otherwise 9 pt.
-        If MsgLB.Text.Length >= 40 Then
+        ' The length measured is the message shown. At 40 characters or more the font is 8.5 pt,
+        ' otherwise 9 pt.
+        If DelCustCD.Length >= 40 Then
             FTSize = 8.5
         Else
             FTSize = 9
@@ -350,7 +350,9 @@ Public Class dialog
                 Dim Ackie As Byte() = Nothing
                 ' The data file is read only for one product. For any other product, xDS must be
                 ' filled elsewhere before any ads appear.
+                ' The tables are emptied first, so that each reading holds the file's rows once.
                 If Application.ProductName = "ClockED" Then
+                    WDialog.xDS.Clear()
                     WDialog.xDS.ReadXml(AppData & "\Pelronor\ClockED\~052312ewwc", XmlReadMode.IgnoreSchema)
                 End If
                 If xDS.WBinary.Rows.Count > 0 Then
@@ -510,11 +512,12 @@ Public Class dialog
                 End If
                 Dim Ackie As Byte() = Nothing
                 If Application.ProductName = "ClockED" Then
+                    WDialog.xDS.Clear()
                     WDialog.xDS.ReadXml(WDialog.AppData & "\Pelronor\ClockED\~052312ewwc", XmlReadMode.IgnoreSchema)
                 End If
-                If WDialog.xDS.WBinary1.Rows.Count > 0 Then
-                    ' As above, Spec_AdVal picks both the row and the column, so the table needs
-                    ' at least Spec_AdVal rows.
+                ' As above, Spec_AdVal picks both the row and the column; a table with fewer rows
+                ' leaves the banner empty for this slot.
+                If WDialog.xDS.WBinary1.Rows.Count >= Spec_AdVal Then
                     Dim xDRow As Adverts.WBinary1Row = WDialog.xDS.WBinary1.Rows((Spec_AdVal - 1))
                     If Spec_AdVal = 1 And xDRow.Is_01AdvertURL1Null = False And xDRow.Is_01Advert1Null = False Then
                         Ackie = xDRow._01Advert1

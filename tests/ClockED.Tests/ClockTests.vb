@@ -269,17 +269,25 @@ Public Class ClockJobTests
         UI.Run(Sub()
                    Dim Strip = ClockTests.Restarted()
                    Assert.Equal(ClockED.My.Resources.Offline_Ad, IO.File.ReadAllBytes(ClockTests.AdFile()))
-                   Dim Banner As Image = Nothing, Link As String = Nothing
+                   Dim Banner As Image = Nothing, Link As String = Nothing, Rows As Integer
                    UI.WhenShown(Function(Open) Open Is Global.Cypher.Cypher.WDialog,
                                 Sub(Open)
                                     Dim Dialog = Global.Cypher.Cypher.WDialog
                                     Banner = Dialog.WebwareAd.Image
                                     Link = GetType(Global.Cypher.dialog).GetField("Adurl", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Dialog)
+                                    ' The next rotation reads the advert file again, and the table holds its 15 rows once.
+                                    Dialog.AdInterval = 10
+                                    UI.Wait(1100)
+                                    Rows = CType(GetType(Global.Cypher.dialog).GetField("xDS", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(Dialog), Global.Cypher.Adverts).WBinary.Rows.Count
                                     Dialog.Cancel_Button.PerformClick()
                                 End Sub)
                    Strip.ClockED_Close()
                    Assert.NotNull(Banner)
                    Assert.Matches("^http://", Link)
+                   Assert.Equal(15, Rows)
+                   ' A program without an advert address of its own stores none.
+                   Assert.Null(Global.Cypher.Cypher.AdURL("Config"))
+                   Assert.Null(Registry.GetValue("HKEY_CURRENT_USER\Software\Pelronor\Config", "AdURL", Nothing))
                End Sub)
     End Sub
 

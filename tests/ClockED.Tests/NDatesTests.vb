@@ -153,4 +153,26 @@ Public Class NDatesTests
                                   Assert.Equal(CType(Window.WebwarePic.Image, Bitmap).GetPixel(20, 20).ToArgb, Seen.GetPixel(0, 0).ToArgb)
                               End Sub))
     End Sub
+
+    <Fact>
+    Public Sub AdvertBanner_FileWithFewerAdvertsThanTheSlot_ShowsNoMessage()
+        UI.Run(Sub()
+                   ClockTests.Clock()
+                   Dim Full = IO.File.ReadAllBytes(ClockTests.AdFile())
+                   Dim Ads As New Global.Cypher.Adverts
+                   Ads.ReadXml(ClockTests.AdFile(), XmlReadMode.IgnoreSchema)
+                   While Ads.WBinary1.Rows.Count > 1
+                       Ads.WBinary1.Rows.RemoveAt(1)
+                   End While
+                   Ads.WriteXml(ClockTests.AdFile())
+                   Global.Cypher.dialog.Spec_AdVal = 1
+                   Try
+                       UI.WhenShown(Function(Open) Open.GetType.Name = "MessageBoxForm", Sub(Open) Throw New Exception("A message box: " & Open.Text))
+                       Global.Cypher.dialog.NDate_Webware()
+                       Assert.Null(Global.Cypher.dialog.NDate_WebwarePic.Image)
+                   Finally
+                       IO.File.WriteAllBytes(ClockTests.AdFile(), Full)
+                   End Try
+               End Sub)
+    End Sub
 End Class
