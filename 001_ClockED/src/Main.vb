@@ -897,6 +897,7 @@ Public Class Main
         Try
             WorkNotification()
             If ClockStyle.StartsWith("h") Then
+                ' A morning label holds the 24-hour time, except in the hour after midnight, shown as 12.
                 If DayIndicatorLB.Text = "▫" And Not TimeLB.Text.StartsWith("12") Then
                     Time = TimeLB.Text
                 Else
