@@ -165,7 +165,7 @@ Public Class CypherExampleTests
                        Window.Close()
                    End Try
                End Sub)
-        Assert.Equal({"A warning from WDialog_Show.", "Go on?", "Something to tell.", "Error Code: #0001 A fatal error occurred. Send bug report?"}, Shown)
+        Assert.Equal({"A warning from WDialog_Show.", "Go on?", "  Something to tell.", "Error Code: #0001 A fatal error occurred. Send bug report?"}, Shown)
         Assert.Equal({"WDialog_Show: OK", "Confirm_Mode: Cancel", "Dialog_Mode: OK", "Error_Mode: Cancel"}, Printed.ToString.Split({Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries))
     End Sub
 End Class

@@ -80,6 +80,8 @@ Public Class TimeTests
                                               Window.HMSNumeric.Value = 0
                                               UI.Click(Window.MinuteLB)
                                               Window.HMSNumeric.Value = 30
+                                              UI.Click(Window.SecondLB)
+                                              Window.HMSNumeric.Value = 0
                                               UI.Click(Window.DateTimeLB)
                                               Window.HMSNumeric.Value = 3
                                               UI.Raise(Window.HMSNumeric, "OnKeyUp", New KeyEventArgs(Keys.Tab))
