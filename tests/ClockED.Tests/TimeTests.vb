@@ -53,13 +53,17 @@ Public Class TimeTests
                                               Assert.False(Window.HourLB.Visible)
                                               Assert.Empty(Recorded(1))
 
-                                              UI.Click(Window.SetBTN)
-                                              Window.HMSNumeric.Value = 14
-                                              UI.Click(Window.MinuteLB)
-                                              Window.HMSNumeric.Value = 30
-                                              UI.Click(Window.SecondLB)
-                                              Window.HMSNumeric.Value = 0
-                                              UI.Click(Window.DateTimeLB)
+                                              ' Opens the editor, sets Hour:30:00 and turns to the date view.
+                                              Dim EditTime = Sub(Hour As Integer)
+                                                                 UI.Click(Window.SetBTN)
+                                                                 Window.HMSNumeric.Value = Hour
+                                                                 UI.Click(Window.MinuteLB)
+                                                                 Window.HMSNumeric.Value = 30
+                                                                 UI.Click(Window.SecondLB)
+                                                                 Window.HMSNumeric.Value = 0
+                                                                 UI.Click(Window.DateTimeLB)
+                                                             End Sub
+                                              EditTime(14)
                                               Assert.Equal({"Date", "MM", "True"}, {Window.DateTimeLB.Text, Window.HMSLB.Text, Window.HourLB.Font.Bold.ToString})
                                               Window.HMSNumeric.Value = 3
                                               UI.Click(Window.MinuteLB)
@@ -76,13 +80,7 @@ Public Class TimeTests
 
                                               ' 00:30 on the first of a month is 22:30 on the day before; Tab in the date view changes no time.
                                               IO.File.Delete(Record)
-                                              UI.Click(Window.SetBTN)
-                                              Window.HMSNumeric.Value = 0
-                                              UI.Click(Window.MinuteLB)
-                                              Window.HMSNumeric.Value = 30
-                                              UI.Click(Window.SecondLB)
-                                              Window.HMSNumeric.Value = 0
-                                              UI.Click(Window.DateTimeLB)
+                                              EditTime(0)
                                               Window.HMSNumeric.Value = 3
                                               UI.Raise(Window.HMSNumeric, "OnKeyUp", New KeyEventArgs(Keys.Tab))
                                               Window.HMSNumeric.Value = 1
