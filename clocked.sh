@@ -22,14 +22,14 @@ build() {
 # The placeholder fonts go into the Fonts folder, where the installer puts the clock's fonts.
 fonts() {
   mkdir -p "$INSTALL/ClockED" "$HOME/.fonts" "$HOME/Desktop" "$HOME/AppData"
-  cp "$ROOT"/001_ClockED/src/Resources/Fonts/* "$HOME/.fonts/"
+  cp "$ROOT"/ClockED/src/Resources/Fonts/* "$HOME/.fonts/"
 }
 
 layout() {
   fonts
   mkdir -p "$CORE"
-  cp "$ROOT"/001_ClockED/src/bin/Debug/net48/*.{exe,dll} "$INSTALL/ClockED/"
-  cp "$ROOT"/002_ClockEDConfig/src/bin/Debug/net48/*.{exe,dll} "$CORE/"
+  cp "$ROOT"/ClockED/src/bin/Debug/net48/*.{exe,dll} "$INSTALL/ClockED/"
+  cp "$ROOT"/ClockEDConfig/src/bin/Debug/net48/*.{exe,dll} "$CORE/"
   cp -r "$ROOT"/stubs/Launcher/bin/Debug/net48/{Launcher.exe,Resources} "$CORE/"
 }
 
