@@ -37,24 +37,24 @@ Public Class Cypher
     End Function
 
     Public Shared Function PresetMode_Text(ByVal Code As String, ByVal Mode As Integer, Optional ByVal TextCode As String = Nothing) As DialogResult
-        If Mode = 0 Or Mode = 1 Or Mode = 4 Or Mode = 5 Then
+        If Mode = Result.Confirm_Mode Or Mode = Result.Del_Custom_Mode Or Mode = Result.Exit_Mode Or Mode = Result.Reset_Mode Then
             WDialog.MsgIconPIC.Image = SystemIcons.Warning.ToBitmap
             dialog.ModeSTR = "Confirmation"
-        ElseIf Mode = 2 Then
+        ElseIf Mode = Result.Dialog_Mode Then
             WDialog.MsgIconPIC.Image = SystemIcons.Information.ToBitmap
             dialog.ModeSTR = "Dialog"
-        ElseIf Mode = 3 AndAlso Code IsNot Nothing AndAlso Code.EndsWith("F") Then
+        ElseIf Mode = Result.Error_Mode AndAlso Code IsNot Nothing AndAlso Code.EndsWith("F") Then
             WDialog.MsgIconPIC.Image = SystemIcons.Error.ToBitmap
             dialog.ModeSTR = "Fatal Error"
-        ElseIf Mode = 3 Then
+        ElseIf Mode = Result.Error_Mode Then
             WDialog.MsgIconPIC.Image = SystemIcons.Error.ToBitmap
             dialog.ModeSTR = "Error"
         End If
 
-        If Mode = 0 Then 'Confirm
+        If Mode = Result.Confirm_Mode Then
             WDialog.MsgLB.Text = Code
 
-        ElseIf Mode = 1 Then  'Del_Custom
+        ElseIf Mode = Result.Del_Custom_Mode Then
             ' For example, "Full" shows "Deleting : Full Background" and "MainText" shows
             ' "Deleting : MainText Color".
             If Code = "Full" Or Code = "Compact" Or Code = "Config" Then
@@ -64,13 +64,13 @@ Public Class Cypher
             End If
             WDialog.MsgLB.Text = "Deleting : " & Code
 
-        ElseIf Mode = 2 Then  'Dialog
+        ElseIf Mode = Result.Dialog_Mode Then
             WDialog.MsgLB.Text = Code
 
-        ElseIf Mode = 3 AndAlso Code IsNot Nothing AndAlso Code.EndsWith("F") Then  'Fatal Error
+        ElseIf Mode = Result.Error_Mode AndAlso Code IsNot Nothing AndAlso Code.EndsWith("F") Then
             WDialog.MsgLB.Text = "Error Code: #" & Code
 
-        ElseIf Mode = 3 Then  'Error
+        ElseIf Mode = Result.Error_Mode Then
             WDialog.MsgLB.Text = "Error Code: #" & Code
             ' In VB, a string compared with Nothing matches both Nothing and an empty string, so
             ' neither one adds a suffix.
@@ -78,7 +78,7 @@ Public Class Cypher
                 WDialog.MsgLB.Text &= " - " & TextCode
             End If
 
-        ElseIf Mode = 5 Then 'Reset
+        ElseIf Mode = Result.Reset_Mode Then
             WDialog.MsgLB.Text = "Are you sure you wish to reset " & Code & "?"
 
         End If
@@ -86,31 +86,29 @@ Public Class Cypher
     End Function
 
     Public Shared Function PresetMode(ByVal Mode As Integer) As DialogResult
-        ' Mode numbers follow the Result enum order, for example 4 = Exit_Mode and 9 =
-        ' UAC_ConfirmSync_mode.
-        If Mode = 1 Or Mode = 4 Or Mode = 8 Then
+        If Mode = Result.Del_Custom_Mode Or Mode = Result.Exit_Mode Or Mode = Result.Theme_Mode Then
             WDialog.MsgIconPIC.Image = SystemIcons.Warning.ToBitmap
             dialog.ModeSTR = "Confirmation"
-        ElseIf Mode = 2 Or Mode = 6 Or Mode = 7 Or Mode = 9 Then
+        ElseIf Mode = Result.Dialog_Mode Or Mode = Result.SetTime_Mode Or Mode = Result.SyncTime_Mode Or Mode = Result.UAC_ConfirmSync_mode Then
             WDialog.MsgIconPIC.Image = SystemIcons.Information.ToBitmap
             dialog.ModeSTR = "Dialog"
         End If
 
 
-        If Mode = 4 Then 'Exit
+        If Mode = Result.Exit_Mode Then
             WDialog.MsgLB.Text = "Are you sure you want to exit?"
 
-        ElseIf Mode = 6 Then
+        ElseIf Mode = Result.SetTime_Mode Then
             WDialog.MsgLB.Text = "Would you like to set the time?"
 
-        ElseIf Mode = 7 Then
+        ElseIf Mode = Result.SyncTime_Mode Then
             Dim SNTPAdr = "time.nist.gov"
             WDialog.MsgLB.Text = "Synchronize local time with '" & SNTPAdr & "'?"
 
-        ElseIf Mode = 8 Then
+        ElseIf Mode = Result.Theme_Mode Then
             WDialog.MsgLB.Text = "Restart required to activate."
 
-        ElseIf Mode = 9 Then
+        ElseIf Mode = Result.UAC_ConfirmSync_mode Then
             ' Users who are not admins see the UAC shield on the OK button.
             If VistaSecurity.IsAdmin() = False Then
                 VistaSecurity.AddShieldToButton(WDialog.OK_Button)
