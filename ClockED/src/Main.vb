@@ -514,16 +514,16 @@ Public Class Main
     End Sub
     Public Sub Essential_1()
         Try
-            Dim Integer_Primary As Integer = My.Computer.Registry.GetValue(RegSTR, "Location", Nothing)
+            Dim LocationX As Integer = My.Computer.Registry.GetValue(RegSTR, "Location", Nothing)
             Dim ReturnVal As Double
-            If Integer_Primary = Nothing Then
+            If LocationX = Nothing Then
                 ReturnVal = My.Computer.Screen.Bounds.Width / 2 - 148.5
                 My.Computer.Registry.SetValue(RegSTR, "Location", ReturnVal, RegistryValueKind.DWord)
             End If
             If AboveBTN.Text = "O" Then
-                Me.Location = New Point(Integer_Primary, 0)
+                Me.Location = New Point(LocationX, 0)
             Else
-                Me.Location = New Point(Integer_Primary, -11)
+                Me.Location = New Point(LocationX, -11)
             End If
         Catch Ex As Exception
 
@@ -575,10 +575,9 @@ Public Class Main
                     ElseIf My.Computer.Registry.GetValue(RegSTR, "Argument", Nothing) = "/AF-R" Then
 
                     ElseIf My.Computer.Registry.GetValue(RegSTR, "Argument", Nothing) = "/ST-A" Then
-                        Dim SyncerDialog As Object = Nothing
                         LoadAssembly = System.Reflection.Assembly.LoadFrom(CoreSTR & "\Config.exe")
                         TypesInAssembly = LoadAssembly.GetType("ClockED_Config.config")
-                        SyncerDialog = TypesInAssembly.InvokeMember("Sync_Time",
+                        TypesInAssembly.InvokeMember("Sync_Time",
                                                                     Reflection.BindingFlags.InvokeMethod,
                                                                     Nothing, Nothing, New Object() {""})
                     ElseIf My.Computer.Registry.GetValue(RegSTR, "Argument", Nothing) = "/CA" Then
@@ -1141,7 +1140,7 @@ Public Class Main
         PSI.Verb = "runas"
 
         Try
-            Dim P As Process = Process.Start(PSI)
+            Process.Start(PSI)
         Catch E As Win32Exception
             Return
         End Try

@@ -99,13 +99,12 @@ Public Class NDates
 
     Public Sub NDates_Webware()
         Try
-            Dim TalkAssemble = New Object
             Main.TypesInCypher = Main.CypherAssembly.GetType("Cypher.dialog")
             ' If the assembly, type or member is missing, the empty Catch leaves WebwarePic as the
             ' empty PictureBox created with the field, and the form loads without it.
             WebwarePic = CType(Main.TypesInCypher.InvokeMember("NDate_WebwarePic", Reflection.BindingFlags.GetProperty, Nothing, "", Nothing), PictureBox)
             Me.Controls.Add(WebwarePic)
-            TalkAssemble = Main.TypesInCypher.InvokeMember("NDate_Webware", Reflection.BindingFlags.InvokeMethod, Nothing, "", Nothing)
+            Main.TypesInCypher.InvokeMember("NDate_Webware", Reflection.BindingFlags.InvokeMethod, Nothing, "", Nothing)
 
         Catch ex As Exception
 

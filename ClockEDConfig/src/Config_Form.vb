@@ -425,16 +425,16 @@ Partial Public Class config
             ' place.
             Dim endPoint As New System.Net.IPEndPoint _
                       (System.Net.IPAddress.Parse(hostname), 37)
-            Dim arr As System.Net.Sockets.Socket
-            arr = New System.Net.Sockets.Socket(System.Net.Sockets.AddressFamily.InterNetwork, _
+            Dim TimeSocket As System.Net.Sockets.Socket
+            TimeSocket = New System.Net.Sockets.Socket(System.Net.Sockets.AddressFamily.InterNetwork, _
                        System.Net.Sockets.SocketType.Stream, System.Net.Sockets.ProtocolType.IP)
             Try
                 ' Connecting also results in the server spitting out time data...
-                arr.Connect(endPoint)
+                TimeSocket.Connect(endPoint)
                 ' A single Receive is taken as the whole reply. Its byte count goes to nSize,
                 ' which decides below whether the reply is decoded.
-                nSize = arr.Receive(buf)
-                arr.Close()
+                nSize = TimeSocket.Receive(buf)
+                TimeSocket.Close()
             Catch ex As Exception
                 Continue For
             End Try

@@ -215,9 +215,9 @@ Partial Public Class config
             TypesInAssembly = MyAssembly.GetType("Cypher.My.Resources.Resources")
             ' The resource property name is "Ico" plus the 1-based position, e.g. index 0 gives
             ' "Ico1", matching the "Ico" value saved as !Icon.
-            Dim b As Icon = CType(TypesInAssembly.InvokeMember("Ico" & SelectIcoDUD.SelectedIndex + 1, System.Reflection.BindingFlags.GetProperty, Type.DefaultBinder, "", New Object() {}), Icon)
-            SelectIcoPIC.Image = b.ToBitmap
-            Me.Icon = b
+            Dim SelectedIco As Icon = CType(TypesInAssembly.InvokeMember("Ico" & SelectIcoDUD.SelectedIndex + 1, System.Reflection.BindingFlags.GetProperty, Type.DefaultBinder, "", New Object() {}), Icon)
+            SelectIcoPIC.Image = SelectedIco.ToBitmap
+            Me.Icon = SelectedIco
         Catch ex As Exception
 
         End Try

@@ -179,7 +179,7 @@ Partial Public Class config
         HMSNumeric.Select(0, HMSNumeric.Value.ToString.Count)
     End Sub
     Sub ClockStyle()
-        Dim Label1 As Label
+        Dim TimeFormatLB As Label
         Dim TimeFormat As Int32 = 0
         ' A system time format starting with "HH" is treated as 24-hour. A missing value falls
         ' back to "hh", which gives 12-hour.
@@ -188,12 +188,12 @@ Partial Public Class config
         Else
             TimeFormat = 12
         End If
-        Label1 = New Label()
-        With Label1
+        TimeFormatLB = New Label()
+        With TimeFormatLB
             .Text = TimeFormat
             .Location = New Point(155, 73)
         End With
-        Controls.Add(Label1)
+        Controls.Add(TimeFormatLB)
     End Sub
     Sub NotYYYY()
         ' This restores the narrow spinner used for the two-digit fields.

@@ -347,7 +347,7 @@ Public Class dialog
                 Else
                     AdVal = AdVal + 1
                 End If
-                Dim Ackie As Byte() = Nothing
+                Dim AdImage As Byte() = Nothing
                 ' The data file is read only for one product. For any other product, xDS must be
                 ' filled elsewhere before any ads appear.
                 ' The tables are emptied first, so that each reading holds the file's rows once.
@@ -362,56 +362,56 @@ Public Class dialog
                     ' AdVal + 1.
                     Dim xDRow As Adverts.WBinaryRow = xDS.WBinary.Rows((AdVal - 1))
                     If AdVal = 1 And xDRow.Is_01AdvertNull = False And xDRow.Is_01AdvertURLNull = False Then
-                        Ackie = xDRow._01Advert
+                        AdImage = xDRow._01Advert
                         Adurl = xDRow._01AdvertURL
                     ElseIf AdVal = 2 And xDRow.Is_02AdvertNull = False And xDRow.Is_02AdvertURLNull = False Then
-                        Ackie = xDRow._02Advert
+                        AdImage = xDRow._02Advert
                         Adurl = xDRow._02AdvertURL
                     ElseIf AdVal = 3 And xDRow.Is_03AdvertNull = False And xDRow.Is_03AdvertURLNull = False Then
-                        Ackie = xDRow._03Advert
+                        AdImage = xDRow._03Advert
                         Adurl = xDRow._03AdvertURL
                     ElseIf AdVal = 4 And xDRow.Is_04AdvertNull = False And xDRow.Is_04AdvertURLNull = False Then
-                        Ackie = xDRow._04Advert
+                        AdImage = xDRow._04Advert
                         Adurl = xDRow._04AdvertURL
                     ElseIf AdVal = 5 And xDRow.Is_05AdvertNull = False And xDRow.Is_05AdvertURLNull = False Then
-                        Ackie = xDRow._05Advert
+                        AdImage = xDRow._05Advert
                         Adurl = xDRow._05AdvertURL
                     ElseIf AdVal = 6 And xDRow.Is_06AdvertNull = False And xDRow.Is_06AdvertURLNull = False Then
-                        Ackie = xDRow._06Advert
+                        AdImage = xDRow._06Advert
                         Adurl = xDRow._06AdvertURL
                     ElseIf AdVal = 7 And xDRow.Is_07AdvertNull = False And xDRow.Is_07AdvertURLNull = False Then
-                        Ackie = xDRow._07Advert
+                        AdImage = xDRow._07Advert
                         Adurl = xDRow._07AdvertURL
                     ElseIf AdVal = 8 And xDRow.Is_08AdvertNull = False And xDRow.Is_08AdvertURLNull = False Then
-                        Ackie = xDRow._08Advert
+                        AdImage = xDRow._08Advert
                         Adurl = xDRow._08AdvertURL
                     ElseIf AdVal = 9 And xDRow.Is_09AdvertNull = False And xDRow.Is_09AdvertURLNull = False Then
-                        Ackie = xDRow._09Advert
+                        AdImage = xDRow._09Advert
                         Adurl = xDRow._09AdvertURL
                     ElseIf AdVal = 10 And xDRow.Is_10AdvertNull = False And xDRow.Is_10AdvertURLNull = False Then
-                        Ackie = xDRow._10Advert
+                        AdImage = xDRow._10Advert
                         Adurl = xDRow._10AdvertURL
                     ElseIf AdVal = 11 And xDRow.Is_11AdvertNull = False And xDRow.Is_11AdvertURLNull = False Then
-                        Ackie = xDRow._11Advert
+                        AdImage = xDRow._11Advert
                         Adurl = xDRow._11AdvertURL
                     ElseIf AdVal = 12 And xDRow.Is_12AdvertNull = False And xDRow.Is_12AdvertURLNull = False Then
-                        Ackie = xDRow._12Advert
+                        AdImage = xDRow._12Advert
                         Adurl = xDRow._12AdvertURL
                     ElseIf AdVal = 13 And xDRow.Is_13AdvertNull = False And xDRow.Is_13AdvertURLNull = False Then
-                        Ackie = xDRow._13Advert
+                        AdImage = xDRow._13Advert
                         Adurl = xDRow._13AdvertURL
                     ElseIf AdVal = 14 And xDRow.Is_14AdvertNull = False And xDRow.Is_14AdvertURLNull = False Then
-                        Ackie = xDRow._14Advert
+                        AdImage = xDRow._14Advert
                         Adurl = xDRow._14AdvertURL
                     ElseIf AdVal = 15 And xDRow.Is_15AdvertNull = False And xDRow.Is_15AdvertURLNull = False Then
-                        Ackie = xDRow._15Advert
+                        AdImage = xDRow._15Advert
                         Adurl = xDRow._15AdvertURL
                     End If
                 End If
-                ' If the image or URL column for this slot is null, Ackie stays Nothing and the
+                ' If the image or URL column for this slot is null, AdImage stays Nothing and the
                 ' banner is cleared, but Adurl keeps its last value.
-                WebwareAd.Image = GetImageFromByteArray(Ackie)
-                Ackie = Nothing
+                WebwareAd.Image = GetImageFromByteArray(AdImage)
+                AdImage = Nothing
                 AdInterval = Nothing
             Else
                 AdInterval = AdInterval + 1
@@ -510,7 +510,7 @@ Public Class dialog
                 Else
                     Spec_AdVal = Spec_AdVal + 1
                 End If
-                Dim Ackie As Byte() = Nothing
+                Dim AdImage As Byte() = Nothing
                 If Application.ProductName = "ClockED" Then
                     WDialog.xDS.Clear()
                     WDialog.xDS.ReadXml(WDialog.AppData & "\Pelronor\ClockED\~052312ewwc", XmlReadMode.IgnoreSchema)
@@ -520,54 +520,54 @@ Public Class dialog
                 If WDialog.xDS.WBinary1.Rows.Count >= Spec_AdVal Then
                     Dim xDRow As Adverts.WBinary1Row = WDialog.xDS.WBinary1.Rows((Spec_AdVal - 1))
                     If Spec_AdVal = 1 And xDRow.Is_01AdvertURL1Null = False And xDRow.Is_01Advert1Null = False Then
-                        Ackie = xDRow._01Advert1
+                        AdImage = xDRow._01Advert1
                         Spec_AdURL = xDRow._01AdvertURL1
                     ElseIf Spec_AdVal = 2 And xDRow.Is_02Advert1Null = False And xDRow.Is_02AdvertURL1Null = False Then
-                        Ackie = xDRow._02Advert1
+                        AdImage = xDRow._02Advert1
                         Spec_AdURL = xDRow._02AdvertURL1
                     ElseIf Spec_AdVal = 3 And xDRow.Is_03Advert1Null = False And xDRow.Is_03AdvertURL1Null = False Then
-                        Ackie = xDRow._03Advert1
+                        AdImage = xDRow._03Advert1
                         Spec_AdURL = xDRow._03AdvertURL1
                     ElseIf Spec_AdVal = 4 And xDRow.Is_04Advert1Null = False And xDRow.Is_04AdvertURL1Null = False Then
-                        Ackie = xDRow._04Advert1
+                        AdImage = xDRow._04Advert1
                         Spec_AdURL = xDRow._04AdvertURL1
                     ElseIf Spec_AdVal = 5 And xDRow.Is_05Advert1Null = False And xDRow.Is_05AdvertURL1Null = False Then
-                        Ackie = xDRow._05Advert1
+                        AdImage = xDRow._05Advert1
                         Spec_AdURL = xDRow._05AdvertURL1
                     ElseIf Spec_AdVal = 6 And xDRow.Is_06Advert1Null = False And xDRow.Is_06AdvertURL1Null = False Then
-                        Ackie = xDRow._06Advert1
+                        AdImage = xDRow._06Advert1
                         Spec_AdURL = xDRow._06AdvertURL1
                     ElseIf Spec_AdVal = 7 And xDRow.Is_07Advert1Null = False And xDRow.Is_07AdvertURL1Null = False Then
-                        Ackie = xDRow._07Advert1
+                        AdImage = xDRow._07Advert1
                         Spec_AdURL = xDRow._07AdvertURL1
                     ElseIf Spec_AdVal = 8 And xDRow.Is_08Advert1Null = False And xDRow.Is_08AdvertURL1Null = False Then
-                        Ackie = xDRow._08Advert1
+                        AdImage = xDRow._08Advert1
                         Spec_AdURL = xDRow._08AdvertURL1
                     ElseIf Spec_AdVal = 9 And xDRow.Is_09Advert1Null = False And xDRow.Is_09AdvertURL1Null = False Then
-                        Ackie = xDRow._09Advert1
+                        AdImage = xDRow._09Advert1
                         Spec_AdURL = xDRow._09AdvertURL1
                     ElseIf Spec_AdVal = 10 And xDRow.Is_10Advert1Null = False And xDRow.Is_10AdvertURL1Null = False Then
-                        Ackie = xDRow._10Advert1
+                        AdImage = xDRow._10Advert1
                         Spec_AdURL = xDRow._10AdvertURL1
                     ElseIf Spec_AdVal = 11 And xDRow.Is_11Advert1Null = False And xDRow.Is_11AdvertURL1Null = False Then
-                        Ackie = xDRow._11Advert1
+                        AdImage = xDRow._11Advert1
                         Spec_AdURL = xDRow._11AdvertURL1
                     ElseIf Spec_AdVal = 12 And xDRow.Is_12Advert1Null = False And xDRow.Is_12AdvertURL1Null = False Then
-                        Ackie = xDRow._12Advert1
+                        AdImage = xDRow._12Advert1
                         Spec_AdURL = xDRow._12AdvertURL1
                     ElseIf Spec_AdVal = 13 And xDRow.Is_13Advert1Null = False And xDRow.Is_13AdvertURL1Null = False Then
-                        Ackie = xDRow._13Advert1
+                        AdImage = xDRow._13Advert1
                         Spec_AdURL = xDRow._13AdvertURL1
                     ElseIf Spec_AdVal = 14 And xDRow.Is_14Advert1Null = False And xDRow.Is_14AdvertURL1Null = False Then
-                        Ackie = xDRow._14Advert1
+                        AdImage = xDRow._14Advert1
                         Spec_AdURL = xDRow._14AdvertURL1
                     ElseIf Spec_AdVal = 15 And xDRow.Is_15Advert1Null = False And xDRow.Is_15AdvertURL1Null = False Then
-                        Ackie = xDRow._15Advert1
+                        AdImage = xDRow._15Advert1
                         Spec_AdURL = xDRow._15AdvertURL1
                     End If
                 End If
-                NDate_WebwarePic.Image = WDialog.GetImageFromByteArray(Ackie)
-                Ackie = Nothing
+                NDate_WebwarePic.Image = WDialog.GetImageFromByteArray(AdImage)
+                AdImage = Nothing
                 Spec_AdInterval = Nothing
             Else
                 Spec_AdInterval = Spec_AdInterval + 1

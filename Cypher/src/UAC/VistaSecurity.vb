@@ -26,7 +26,7 @@ Namespace UAC
             PSI.Verb = "runas"
 
             Try
-                Dim P As Process = Process.Start(PSI)
+                Process.Start(PSI)
             Catch E As Win32Exception
                 Return
             End Try
